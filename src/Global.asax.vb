@@ -41,6 +41,7 @@ Public Class [Global]
 
     Public Sub Application_Error(sender As Object, e As EventArgs)
         'Fires when an error occurs
+        LogGeneralException()
     End Sub
 
     ''' <summary>

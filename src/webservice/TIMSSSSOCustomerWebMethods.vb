@@ -99,4 +99,19 @@ Namespace webservice
         Public Errors() As String
         Public VendorToken As String
     End Class
+
+    Public Class CustomerTokenDecryptResult
+        Public Errors() As String
+        Public CustomerToken As String
+    End Class
+
+    Public Class AuthorizeAccessResult
+        Public Errors() As String
+        Public Result As Boolean
+    End Class
+
+    Public Class SSOCustomerUpdateResult
+        Public Errors() As String
+        Public Result As Boolean
+    End Class
 End Namespace

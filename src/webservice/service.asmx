@@ -1,0 +1,1 @@
+<%@ WebService Class="TIMSSSSO.Web.webservice.service" %>
