@@ -95,7 +95,7 @@ Partial Public Class DefaultLogin
                     Dim XmlDoc As New System.Xml.XmlDocument()
                     'no context, or context.application so just do it.
 
-                    xmlFile = Server.MapPath("~\LoginTemplates\SSOSetting.xml")
+                    xmlFile = Server.MapPath("~/LoginTemplates/SSOSetting.xml")
                     XmlDoc.Load(xmlFile)
 
                     Application("ActiveAccountSetting") = ConvertSettingsToObject(XmlDoc)

@@ -107,10 +107,13 @@ Public Module Fixture
 
     ''' <summary>A new vendor granted the given web-service methods (all of them when none are named).</summary>
     Public Function NewVendor(ParamArray methods As String()) As Vendor
-        Dim id As Integer = CInt(Db.Scalar("select coalesce(max(id), 0) + 1 from vendor"))
         Dim name As String = Unique("vendor")
-        Db.Execute("insert into vendor (id, name, identifier, username, password, block) values (@id, @name, @id + 1000, @name, @password, @block)",
-                   "id", id, "name", name, "password", Guid.NewGuid().ToString("N").ToUpper(), "block", Guid.NewGuid().ToString("N").ToUpper())
+        Dim id As Integer
+        SyncLock Random
+            id = CInt(Db.Scalar("insert into vendor (id, name, identifier, username, password, block) " &
+                                "select coalesce(max(id), 0) + 1, @name, coalesce(max(id), 0) + 1001, @name, @password, @block from vendor returning id",
+                                "name", name, "password", Guid.NewGuid().ToString("N").ToUpper(), "block", Guid.NewGuid().ToString("N").ToUpper()))
+        End SyncLock
         Db.Execute("insert into vendorwebservicesecurity (vendorid, webserviceid, grantaccess) select @id, id, 1 from webservice where @all or name = any(@methods)",
                    "id", id, "all", methods.Length = 0, "methods", methods)
         Dim v As New Vendor()
