@@ -140,7 +140,7 @@ Public MustInherit Class RoleConfiguration
             ElseIf Not String.IsNullOrEmpty(txtRoleIdSearch.Text) Then
                 sWhere = "RoleId like '" & EscapeSqlText(txtRoleIdSearch.Text) & "%'"
             ElseIf Not String.IsNullOrEmpty(txtRoleDescrSearch.Text) Then
-                sWhere = "RoleId like '" & EscapeSqlText(txtRoleDescrSearch.Text) & "%'"
+                sWhere = "RoleDescription like '" & EscapeSqlText(txtRoleDescrSearch.Text) & "%'"
             End If
             If Not GetRoles(sWhere, "RoleId asc", 1, 50) Then
                 Return False

@@ -79,6 +79,7 @@ Public Class UserControlBase
             Dim getResponse As HttpWebResponse = CType(getRequest.GetResponse(), HttpWebResponse)
             Dim reader As StreamReader = New StreamReader(getResponse.GetResponseStream)
             Dim responseText As String = reader.ReadToEnd()
+            reader.Close()
             If responseText = "NO" Then
                 Return String.Empty
             Else

@@ -49,7 +49,7 @@ returns table (column_name text) language sql stable as $$
     order by c.ordinal_position
 $$;
 
--- '0' when the query runs, else the error text. The query's effects are always undone: after it runs,
+-- '0' when the query runs, else the database's error is raised (the data service passes it on). The query's effects are always undone: after it runs,
 -- raising ZZ000 rolls the block back.
 create or replace function ValidateSQLQuery(ip_sql_query text)
 returns table (error_message_statement text) language plpgsql as $$
@@ -59,7 +59,7 @@ begin
         raise sqlstate 'ZZ000';
     exception
         when sqlstate 'ZZ000' then error_message_statement := '0';
-        when others then error_message_statement := SQLERRM;
+        when others then raise;
     end;
     return next;
 end
