@@ -81,20 +81,20 @@ Public Class SSODataAccess
                                  addOper As String, addDate As Date, editOper As String, concurrencyId As Integer,
                                  isTIMSSVendor As Boolean, isAdminVendor As Boolean, emailAddress As String,
                                  ByRef id As Integer) As Boolean
-        id = GetNextId("select max(id) from vendor")
-        Return Db.Execute("insert into vendor (id, name, identifier, username, password, block, licensekey, " &
-                          "licensestartdate, licenseenddate, loginredirecturl, killsessionurl, enablekillsessionurl, " &
-                          "addoper, adddate, editoper, concurrencyid, istimssvendor, isadminvendor, emailaddress) " &
-                          "values (@id, @name, @identifier, @username, @password, @block, @licensekey, " &
-                          "@licensestartdate, @licenseenddate, @loginredirecturl, @killsessionurl, @enablekillsessionurl, " &
-                          "@addoper, @adddate, @editoper, @concurrencyid, @istimssvendor, @isadminvendor, @emailaddress)",
-                          "id", id, "name", name, "identifier", identifier, "username", userName,
-                          "password", password, "block", block, "licensekey", licenseKey,
-                          "licensestartdate", DateOrNothing(licenseStartDate), "licenseenddate", DateOrNothing(licenseEndDate),
-                          "loginredirecturl", loginRedirectUrl, "killsessionurl", killSessionUrl,
-                          "enablekillsessionurl", enableKillSessionUrl, "addoper", addOper, "adddate", addDate,
-                          "editoper", editOper, "concurrencyid", concurrencyId,
-                          "istimssvendor", isTIMSSVendor, "isadminvendor", isAdminVendor, "emailaddress", emailAddress) = 1
+        id = CInt(Db.Scalar("insert into vendor (id, name, identifier, username, password, block, licensekey, " &
+                            "licensestartdate, licenseenddate, loginredirecturl, killsessionurl, enablekillsessionurl, " &
+                            "addoper, adddate, editoper, concurrencyid, istimssvendor, isadminvendor, emailaddress) " &
+                            "select coalesce(max(id), 0) + 1, @name, @identifier, @username, @password, @block, @licensekey, " &
+                            "@licensestartdate, @licenseenddate, @loginredirecturl, @killsessionurl, @enablekillsessionurl, " &
+                            "@addoper, @adddate, @editoper, @concurrencyid, @istimssvendor, @isadminvendor, @emailaddress from vendor returning id",
+                            "name", name, "identifier", identifier, "username", userName,
+                            "password", password, "block", block, "licensekey", licenseKey,
+                            "licensestartdate", DateOrNothing(licenseStartDate), "licenseenddate", DateOrNothing(licenseEndDate),
+                            "loginredirecturl", loginRedirectUrl, "killsessionurl", killSessionUrl,
+                            "enablekillsessionurl", enableKillSessionUrl, "addoper", addOper, "adddate", addDate,
+                            "editoper", editOper, "concurrencyid", concurrencyId,
+                            "istimssvendor", isTIMSSVendor, "isadminvendor", isAdminVendor, "emailaddress", emailAddress))
+        Return True
     End Function
 
     ''' <summary>Every web service with the vendor's grant row if any: Id, Name, VendorId, GrantAccess.</summary>

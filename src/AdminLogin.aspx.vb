@@ -27,9 +27,6 @@ Public Class AdminLogin
 
     ''' <summary>True when the credentials are a vendor's and that vendor is an administrator.</summary>
     Private Shared Function IsAdministrator(user As String, pwd As String) As Boolean
-        If String.IsNullOrEmpty(user) OrElse String.IsNullOrEmpty(pwd) Then
-            Return False
-        End If
         If Not Business.Vendor.Authenticate(user, pwd) Then
             Return False
         End If

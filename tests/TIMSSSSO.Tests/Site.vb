@@ -110,8 +110,9 @@ Public Module Fixture
         Dim name As String = Unique("vendor")
         Dim id As Integer
         SyncLock Random
+            ' Negative ids and identifiers stay clear of the ones the admin screen gives (max + 1).
             id = CInt(Db.Scalar("insert into vendor (id, name, identifier, username, password, block) " &
-                                "select coalesce(max(id), 0) + 1, @name, coalesce(max(id), 0) + 1001, @name, @password, @block from vendor returning id",
+                                "select coalesce(min(id), 0) - 1, @name, coalesce(min(id), 0) - 1, @name, @password, @block from vendor where id < 0 returning id",
                                 "name", name, "password", Guid.NewGuid().ToString("N").ToUpper(), "block", Guid.NewGuid().ToString("N").ToUpper()))
         End SyncLock
         Db.Execute("insert into vendorwebservicesecurity (vendorid, webserviceid, grantaccess) select @id, id, 1 from webservice where @all or name = any(@methods)",
