@@ -68,9 +68,11 @@ http {
 CONF
 nginx -c "$run/nginx.conf"
 
-# Wait until the site answers (the first request compiles the pages).
+# Wait until the site answers; the first requests compile the pages, the user controls and the web service.
 for i in $(seq 1 60); do
-    if curl -s -o /dev/null -m 60 http://127.0.0.1:8080/SSO/webservice/service.asmx; then break; fi
+    if curl -sf -o /dev/null -m 120 http://127.0.0.1:8080/SSO/Login.aspx; then break; fi
     sleep 1
 done
+curl -s -o /dev/null -m 120 http://127.0.0.1:8080/SSO/webservice/service.asmx
+curl -s -o /dev/null -m 120 http://127.0.0.1:8080/member/ValidateUser.aspx
 echo "Site: http://127.0.0.1:8080/SSO/  (administrator vendor: $(PGPASSWORD=sso psql -qAt -h 127.0.0.1 -U sso -d sso -c "select username || ' / ' || password from vendor where isadminvendor order by id limit 1"))"
