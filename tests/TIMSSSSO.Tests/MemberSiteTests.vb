@@ -160,6 +160,11 @@ Public Class MemberSiteTests
 
         Activate(browser, "M1003", "brown", "60601")
         Assert.Contains("Register.aspx?" & VendorQuery(v) & "&CID=", browser.Location)
+        Dim cancel As New Browser()
+        cancel.Get(browser.Location)
+        cancel.Post(Form("RegisterUserControl1$CancelButton", "Cancel"))
+        Assert.Equal(Browser.Root & "Login.aspx?" & VendorQuery(v), cancel.Location)
+
         Dim userName As String = Unique("carol")
         browser.Get(browser.Location)
         browser.Post(RegisterForm(userName, userName & "@mail.example", "secret123", "secret123"))

@@ -55,16 +55,16 @@ Public Class WebServiceTests
     End Sub
 
     <Fact>
-    Public Sub VendorTokenEncryptOverHttpPostAndCustomerTokenDecrypt()
+    Public Sub VendorTokenEncryptOverHttpPostSignsInAndCustomerTokenDecryptReadsTheCt()
         Dim v As Vendor = NewVendor()
-        Dim web As New WebClient()
         Dim form As New Specialized.NameValueCollection From {
             {"vendorUsername", v.UserName}, {"vendorPassword", v.Password}, {"vendorBlock", v.Block}, {"url", VendorUrl}}
-        Dim answer As XElement = XElement.Parse(Text.Encoding.UTF8.GetString(web.UploadValues(Browser.Root & "webservice/service.asmx/VendorTokenEncrypt", form)))
-        Assert.Equal(VendorUrl, v.Decrypt(answer.Field("VendorToken")).Value)
+        Dim answer As XElement = XElement.Parse(Text.Encoding.UTF8.GetString(New WebClient().UploadValues(Browser.Root & "webservice/service.asmx/VendorTokenEncrypt", form)))
+        Dim member As Browser = MemberSiteTests.SignIn(v, NewCustomer(), query:="vi=" & v.Identifier & "&vt=" & Uri.EscapeDataString(answer.Field("VendorToken")))
+        Dim ct As String = Text.RegularExpressions.Regex.Match(member.Location, "ct=(\w+)").Groups(1).Value
 
-        Dim ct As String = v.Encrypt(New Token("customer-token-1"))
-        Assert.Equal("customer-token-1", CallAs(v, "CustomerTokenDecrypt", "vendorBlock", v.Block, "customerToken", ct).Field("CustomerToken"))
+        Dim token As String = CallAs(v, "CustomerTokenDecrypt", "vendorBlock", v.Block, "customerToken", ct).Field("CustomerToken")
+        Assert.Equal("true", CallAs(v, "SSOCustomerTokenIsValid", "customerToken", token).Field("Valid"))
         Assert.NotNull(CallAs(v, "CustomerTokenDecrypt", "vendorBlock", v.Block, "customerToken", "zz").Field("Errors"))
     End Sub
 
