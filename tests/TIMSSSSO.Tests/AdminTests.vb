@@ -228,7 +228,7 @@ Public Class AdminTests
         Dim id As String = Unique("ARole")
         Roles.Add(id)
         Db.Execute("with r as (insert into imsrole (roleid, roledescription, roletablesource, customerkeytemplate, accessleveltype, rolestarttime) " &
-                   "values (@id, 'Readers', 'subscriptions', 'memberid | productcode', 0, '2026-12-01 08:00') returning roleid) " &
+                   "values (@id, 'Readers of ' || @id, 'subscriptions', 'memberid | productcode', 0, '2026-12-01 08:00') returning roleid) " &
                    "insert into imsroledetail (roleid, updatetype, sqlcriteria, runinterval) select roleid, 'E', 'status = ''A''', 86400 from r", "id", id)
         Return id
     End Function
@@ -270,13 +270,15 @@ Public Class AdminTests
     End Sub
 
     <Fact>
-    Public Sub RoleSearchListsAllRolesOrAlertsNoRecords()
+    Public Sub RoleSearchListsAllRolesFindsByDescriptionOrAlertsNoRecords()
         Dim id As String = NewRole()
         Dim browser As Browser = SignedInAdmin("3")
         Submit(browser, "btnQueryRole1", "Search")
         Assert.Contains("<td>" & id & "</td>", browser.Html)
         Assert.Equal(Math.Min(50L, CLng(Db.Scalar("select count(*) from imsrole"))), CLng(Regex.Matches(browser.Html, "Select\$\d+").Count))
-        Submit(browser, "txtRoleIdSearch", "none-" & id, "btnQueryRole1", "Search")
+        Submit(browser, "txtRoleDescrSearch", "Readers of " & id, "btnQueryRole1", "Search")
+        Assert.Equal(1, Regex.Matches(browser.Html, "Select\$\d+").Count)
+        Submit(browser, "txtRoleIdSearch", "none-" & id, "txtRoleDescrSearch", "", "btnQueryRole1", "Search")
         Assert.True(Alerted(browser, "No Records Found"))
     End Sub
 
@@ -297,7 +299,7 @@ Public Class AdminTests
         Dim browser As Browser = NewRoleScreen()
         Submit(browser, "txtRoleID", id, "txtRoleDescr", "Other", "btnSave", "Save")
         Assert.True(Alerted(browser, "Role Id: " & id & "already Exists."))
-        Assert.Equal("Readers", CStr(Db.Scalar("select roledescription from imsrole where roleid = @id", "id", id)))
+        Assert.Equal("Readers of " & id, CStr(Db.Scalar("select roledescription from imsrole where roleid = @id", "id", id)))
     End Sub
 
     <Fact>
