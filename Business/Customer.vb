@@ -29,14 +29,12 @@ Public Class Customer
     Public Property Id As Integer
     Public Property UserName As String
     Public Property Email As String
-    Public Property FirstName As String
-    Public Property LastName As String
     Public Property DisableAccountFlag As Boolean
     Public Property ChangeEmailRequired As Boolean
 
     Private _sessionIdentifier As String
 
-    Private Const SelectCustomer As String = "select c.id, c.username, c.email, c.firstname, c.lastname, c.disableaccountflag, c.changeemailrequired from customer c "
+    Private Const SelectCustomer As String = "select c.id, c.username, c.email, c.disableaccountflag, c.changeemailrequired from customer c "
 
 #Region "Loading"
 
@@ -74,8 +72,6 @@ Public Class Customer
         Id = CInt(row("id"))
         UserName = CStr(row("username"))
         Email = CStr(row("email"))
-        FirstName = Convert.ToString(row("firstname"))
-        LastName = Convert.ToString(row("lastname"))
         DisableAccountFlag = CBool(row("disableaccountflag"))
         ChangeEmailRequired = CBool(row("changeemailrequired"))
     End Sub

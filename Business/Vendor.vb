@@ -12,10 +12,9 @@ Public Class Vendor
     Public Property UserName As String
     Public Property Password As String
     Public Property Block As String
-    Public Property IsTIMSSVendor As Boolean
     Public Property IsAdminVendor As Boolean
 
-    Private Const SelectVendor As String = "select id, name, identifier, username, password, block, istimssvendor, isadminvendor from vendor "
+    Private Const SelectVendor As String = "select id, name, identifier, username, password, block, isadminvendor from vendor "
 
     ''' <summary>Loads the vendor by its identifier; throws when there is none.</summary>
     Public Sub Load(identifier As Integer)
@@ -38,7 +37,6 @@ Public Class Vendor
         UserName = CStr(row("username"))
         Password = CStr(row("password"))
         Block = CStr(row("block"))
-        IsTIMSSVendor = CBool(row("istimssvendor"))
         IsAdminVendor = CBool(row("isadminvendor"))
     End Sub
 
