@@ -11,7 +11,7 @@ Partial Public MustInherit Class SSOVendorEmail
     Dim oSSODataAccess As New SSODataAccess
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
-            If (Request("EmailAddress") IsNot Nothing) Then
+            If (Request("EmailAddress") IsNot Nothing) AndAlso Not IsPostBack Then
                 txtTo.Text = Request("EmailAddress")
             End If
             If (Not IsPostBack) Then

@@ -193,7 +193,7 @@ Public Class AdminTests
     End Sub
 
     <Fact>
-    Public Sub EmailLinkOpensTheMailPanelAndSendMailsFromTheAdministrator()
+    Public Sub EmailLinkOpensTheMailPanelAlertsABadAddressAndSendsFromTheAdministrator()
         Dim v As Vendor = NewVendor()
         Dim address As String = v.UserName & "@vendor.example"
         Db.Execute("update vendor set emailaddress = @address where id = @id", "address", address, "id", v.Id)
@@ -202,19 +202,13 @@ Public Class AdminTests
         Assert.StartsWith(Browser.Root & "Admin_SSO_IMS.aspx?s=2", browser.Location)
         browser.Follow()
         Assert.Equal(address, Field(browser, "txtTo"))
-        Submit(browser, "txtSubject", "Licence " & v.UserName, "txtMessage", "Your licence is renewed.", "btnSend", "Send")
+        Fire(browser, "txtTo", "", "txtTo", "not an address")
+        Assert.True(Alerted(browser, "Invalid Email Address"))
+        Submit(browser, "txtTo", address, "txtSubject", "Licence " & v.UserName, "txtMessage", "Your licence is renewed.", "btnSend", "Send")
+        Assert.False(Alerted(browser, "Invalid Email Address"))
         Dim mail As String = MailTo(address)
         Assert.Contains("From: ssoadmin@sso.example", mail)
         Assert.Contains("Subject: Licence " & v.UserName, mail)
-    End Sub
-
-    <Fact>
-    Public Sub BadAddressTypedInIsAlerted()
-        Dim browser As Browser = SignedInAdmin("2")
-        Fire(browser, "txtTo", "", "txtTo", "not an address")
-        Assert.True(Alerted(browser, "Invalid Email Address"))
-        Fire(browser, "txtTo", "", "txtTo", "someone@vendor.example")
-        Assert.False(Alerted(browser, "Invalid Email Address"))
     End Sub
 
 #End Region
