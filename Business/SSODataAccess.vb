@@ -106,7 +106,10 @@ Public Class SSODataAccess
     End Function
 
     Public Sub WebServiceSecurityGrantAccess(vendorId As Integer, webServiceId As Integer, user As String)
-        SetGrantAccess(vendorId, webServiceId, 1, user)
+        Db.Execute("insert into vendorwebservicesecurity (vendorid, webserviceid, grantaccess, addoper, adddate) " &
+                   "values (@vendorid, @webserviceid, 1, @oper, @now) " &
+                   "on conflict (vendorid, webserviceid) do update set grantaccess = 1",
+                   "vendorid", vendorId, "webserviceid", webServiceId, "oper", user, "now", ServiceLocator.DateTime.Now)
     End Sub
 
     ''' <summary>Removes the grant row, so a vendor without grants has no rows that keep it from being deleted.</summary>
@@ -335,14 +338,6 @@ Public Class SSODataAccess
         result.Tables.Add(total)
         Return result
     End Function
-
-    Private Shared Sub SetGrantAccess(vendorId As Integer, webServiceId As Integer, grantAccess As Integer, user As String)
-        Db.Execute("insert into vendorwebservicesecurity (vendorid, webserviceid, grantaccess, addoper, adddate) " &
-                   "values (@vendorid, @webserviceid, @grantaccess, @oper, @now) " &
-                   "on conflict (vendorid, webserviceid) do update set grantaccess = excluded.grantaccess",
-                   "vendorid", vendorId, "webserviceid", webServiceId, "grantaccess", grantAccess,
-                   "oper", user, "now", ServiceLocator.DateTime.Now)
-    End Sub
 
     ''' <summary>The date in text (as the screens show it), or Nothing (NULL) when the text is empty.</summary>
     Private Shared Function DateOrNothing(text As String) As Object
