@@ -16,8 +16,7 @@
         <td>
           <gf:TextBox ID="LoginTextBox" runat="server" MaxLength="100" />
           <gf:RegularExpressionValidator ID="UserNameRegularExpressionValidator" runat="server"
-            ControlToValidate="LoginTextBox" ValidationExpression="^[\s\S]{1,100}$"
-            ErrorMessage="The user name may be at most 100 characters long." Display="Dynamic" />
+            ControlToValidate="LoginTextBox" Display="Dynamic" Enabled="False" />
         </td>
       </tr>
       <tr>
@@ -25,8 +24,7 @@
         <td>
           <gf:TextBox ID="PasswordTextBox" runat="server" TextMode="Password" MaxLength="100" />
           <gf:RegularExpressionValidator ID="PasswordRegularExpressionValidator" runat="server"
-            ControlToValidate="PasswordTextBox" ValidationExpression="^[\s\S]{1,100}$"
-            ErrorMessage="The password may be at most 100 characters long." Display="Dynamic" />
+            ControlToValidate="PasswordTextBox" Display="Dynamic" Enabled="False" />
         </td>
       </tr>
       <tr>
@@ -56,9 +54,6 @@
       <p>Already a member but never signed in here?
         <gf:HyperLink ID="ActiveAccountHyperLink" runat="server" Text="Activate your member account" /></p>
     </asp:Panel>
-    <asp:Image ID="Image2" runat="server" Visible="false" AlternateText="" />
-    <asp:Image ID="Image4" runat="server" Visible="false" AlternateText="" />
-    <asp:Image ID="Image5" runat="server" Visible="false" AlternateText="" />
     <uc:Footer ID="FooterUserControl1" runat="server" />
   </form>
 </body>

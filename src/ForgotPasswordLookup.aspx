@@ -14,16 +14,6 @@
     <gf:BusinessValidator ID="CustomBusinessValidator" runat="server" />
     <uc:LookUpEmail ID="LookUpEmailUserControl1" runat="server" />
     <uc:ForgotPassword ID="ForgotPasswordUserControl1" runat="server" />
-    <%-- Declared by the page class but not used by it. --%>
-    <asp:PlaceHolder ID="UnusedPlaceHolder" runat="server" Visible="false">
-      <gf:FieldLabel ID="LoginLabel" runat="server" />
-      <gf:TextBox ID="LoginTextBox" runat="server" />
-      <gf:FieldLabel ID="PasswordLabel" runat="server" />
-      <gf:TextBox ID="PasswordTextBox" runat="server" TextMode="Password" />
-      <gf:Button ID="SubmitButton" runat="server" CausesValidation="false" />
-      <gf:Button ID="RegisterButton" runat="server" CausesValidation="false" />
-      <gf:Label ID="VersionLabel" runat="server" />
-    </asp:PlaceHolder>
   </form>
 </body>
 </html>

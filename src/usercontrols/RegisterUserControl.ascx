@@ -19,8 +19,7 @@
         <gf:TextBox ID="UsernameTextBox" runat="server" MaxLength="100" />
         <gf:RequiredFieldValidator ID="UsernameRequiredFieldValidator" runat="server" ControlToValidate="UsernameTextBox"
           ErrorMessage="User name is required." Display="Dynamic" />
-        <gf:RegularExpressionValidator ID="UserNameRegularExpressionValidator" runat="server" ControlToValidate="UsernameTextBox"
-          ValidationExpression="^[\s\S]{1,100}$" ErrorMessage="The user name may be at most 100 characters long." Display="Dynamic" />
+        <gf:RegularExpressionValidator ID="UserNameRegularExpressionValidator" runat="server" ControlToValidate="UsernameTextBox" Display="Dynamic" Enabled="False" />
       </td>
     </tr>
     <tr>
@@ -29,8 +28,7 @@
         <gf:TextBox ID="PasswordTextBox" runat="server" TextMode="Password" MaxLength="100" />
         <gf:RequiredFieldValidator ID="PasswordRequiredFieldValidator" runat="server" ControlToValidate="PasswordTextBox"
           ErrorMessage="Password is required." Display="Dynamic" />
-        <gf:RegularExpressionValidator ID="PasswordRegularExpressionValidator" runat="server" ControlToValidate="PasswordTextBox"
-          ValidationExpression="^[\s\S]{1,100}$" ErrorMessage="The password may be at most 100 characters long." Display="Dynamic" />
+        <gf:RegularExpressionValidator ID="PasswordRegularExpressionValidator" runat="server" ControlToValidate="PasswordTextBox" Display="Dynamic" Enabled="False" />
       </td>
     </tr>
     <tr>

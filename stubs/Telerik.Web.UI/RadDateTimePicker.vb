@@ -1,7 +1,5 @@
 ' Stand-in for Telerik's RadDateTimePicker: a text box holding a date and time; the posted text sets
 ' SelectedDate (empty or unreadable text clears it), which is kept across postbacks.
-Imports System.ComponentModel
-Imports System.ComponentModel.Design.Serialization
 Imports System.Globalization
 Imports System.Web.UI
 
@@ -13,7 +11,6 @@ Namespace Global.Telerik.Web.UI
 
         Private Const DateFormat As String = "yyyy-MM-dd HH:mm"
 
-        <TypeConverter(GetType(NullableDateConverter))>
         Public Property SelectedDate As Date?
             Get
                 Return CType(ViewState("SelectedDate"), Date?)
@@ -63,33 +60,6 @@ Namespace Global.Telerik.Web.UI
                 Return value
             End If
             Return Nothing
-        End Function
-
-    End Class
-
-    ''' <summary>Lets markup set SelectedDate="2024-01-31 09:00".</summary>
-    Public Class NullableDateConverter
-        Inherits TypeConverter
-
-        Public Overrides Function CanConvertFrom(context As ITypeDescriptorContext, sourceType As Type) As Boolean
-            Return sourceType Is GetType(String) OrElse MyBase.CanConvertFrom(context, sourceType)
-        End Function
-
-        Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As CultureInfo, value As Object) As Object
-            If TypeOf value Is String Then Return RadDateTimePicker.ParseDate(CStr(value))
-            Return MyBase.ConvertFrom(context, culture, value)
-        End Function
-
-        ' The page compiler writes the parsed date into the page's code as New Date(ticks).
-        Public Overrides Function CanConvertTo(context As ITypeDescriptorContext, destinationType As Type) As Boolean
-            Return destinationType Is GetType(InstanceDescriptor) OrElse MyBase.CanConvertTo(context, destinationType)
-        End Function
-
-        Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As CultureInfo, value As Object, destinationType As Type) As Object
-            If destinationType Is GetType(InstanceDescriptor) AndAlso TypeOf value Is Date Then
-                Return New InstanceDescriptor(GetType(Date).GetConstructor({GetType(Long)}), New Object() {CDate(value).Ticks})
-            End If
-            Return MyBase.ConvertTo(context, culture, value, destinationType)
         End Function
 
     End Class

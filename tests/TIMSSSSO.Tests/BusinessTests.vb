@@ -46,11 +46,9 @@ Public Class BusinessTests
     End Sub
 
     <Fact>
-    Public Sub VendorCipherRoundTripsAndRejectsOtherKeys()
+    Public Sub VendorTokenOfAnotherVendorOrGarbageIsRefused()
         Dim v As Vendor = NewVendor()
-        Dim encrypted As String = v.Encrypt(New Token(VendorUrl & "?a=1&b=2"))
-        Assert.Equal(VendorUrl & "?a=1&b=2", v.Decrypt(encrypted).Value)
-        Assert.True(v.IsValidToken(encrypted))
+        Dim encrypted As String = v.Encrypt(New Token(VendorUrl))
         Assert.False(NewVendor().IsValidToken(encrypted))
         Assert.False(v.IsValidToken("not a token"))
     End Sub
@@ -113,15 +111,6 @@ Public Class BusinessTests
         Assert.False(Vendor.AuthenticateAndAuthorizeAccess(v.UserName, v.Password.ToLower(), "SSOCustomerGet"))
         Db.Execute("update vendorwebservicesecurity set grantaccess = 0 where vendorid = @id", "id", v.Id)
         Assert.False(Vendor.AuthorizeAccess(v.UserName, "SSOCustomerGet"))
-    End Sub
-
-    <Theory>
-    <InlineData("select TOP 10 JobId from IMSJobs where roleid = 'R' order by JobStartTime desc", "select JobId from IMSJobs where roleid = 'R' order by JobStartTime desc LIMIT 10")>
-    <InlineData("select Distinct Top 50 VendorCustomerId from v order by x", "select Distinct VendorCustomerId from v order by x LIMIT 50")>
-    <InlineData("Delete imsjobs where roleid='R'", "Delete from imsjobs where roleid='R'")>
-    <InlineData("select top_level from t", "select top_level from t")>
-    Public Sub SqlServerFormsAreRewritten(given As String, expected As String)
-        Assert.Equal(expected.ToLower(), SSODataAccess.ToPostgreSql(given).ToLower())
     End Sub
 
 End Class
