@@ -144,7 +144,8 @@ Public Class Customer
     End Sub
 
     Public Shared Sub LogoutByToken(customerToken As String)
-        Db.Execute("update ssosession set enddate = @now where enddate is null and sessionidentifier = (select sessionidentifier from customertoken where token = @token)",
+        Db.Execute("update ssosession set enddate = @now where enddate is null and customerid = " &
+                   "(select s.customerid from customertoken t join ssosession s on s.sessionidentifier = t.sessionidentifier where t.token = @token)",
                    "now", ServiceLocator.DateTime.Now, "token", customerToken)
     End Sub
 

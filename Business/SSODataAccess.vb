@@ -10,13 +10,16 @@ Public Class SSODataAccess
                                                    RegexOptions.IgnoreCase Or RegexOptions.Singleline)
     Private Shared ReadOnly DeleteWithoutFrom As New Regex("^(\s*delete\s+)(?!from\b)([\w.]+\s+where\b)",
                                                            RegexOptions.IgnoreCase)
+    Private Shared ReadOnly QuotedTextOrLike As New Regex("'(?:[^']|'')*'|\blike\b", RegexOptions.IgnoreCase)
 
     ''' <summary>
-    ''' Rewrites the two SQL Server forms PostgreSQL cannot parse and nothing else:
+    ''' Rewrites the two SQL Server forms PostgreSQL cannot parse, and like, and nothing else:
     ''' "select [distinct] top N rest" becomes "select [distinct] rest LIMIT N",
-    ''' "delete table where" becomes "delete from table where".
+    ''' "delete table where" becomes "delete from table where",
+    ''' like outside quoted text becomes ilike (SQL Server compares without case).
     ''' </summary>
     Public Shared Function ToPostgreSql(sql As String) As String
+        sql = QuotedTextOrLike.Replace(sql, Function(m) If(m.Value.StartsWith("'"), m.Value, "ilike"))
         Dim match As Match = SelectTop.Match(sql)
         If match.Success Then
             Return match.Groups(1).Value & match.Groups(3).Value & " LIMIT " & match.Groups(2).Value

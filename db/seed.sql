@@ -32,7 +32,10 @@ INSERT INTO webservice (id, name) VALUES
     (27, 'TIMSSCustomerIdentifierSet'),
     (28, 'VendorSSOCustomerIdentifierGet'),
     (29, 'VendorSSOCustomerIdentifierSet'),
-    (30, 'VendorTokenEncrypt');
+    (30, 'VendorTokenEncrypt'),
+    (31, 'SSOCustomerGetByCustomerToken'),
+    (32, 'SSOCustomerRegisterLogin'),
+    (33, 'SSOCustomerRegisterWithRandomPassword');
 
 INSERT INTO vendor (id, name, identifier, username, password, block, addoper, adddate, istimssvendor, isadminvendor, emailaddress)
 VALUES (1, 'Administrator', 1, 'admin', upper(md5(random()::text)), upper(md5(random()::text)), 'SETUP', now(), true, true, 'ssoadmin@sso.example');

@@ -30,10 +30,10 @@
     <asp:GridView ID="grdSSOSearchList" runat="server" AutoGenerateColumns="false" CellPadding="3">
       <Columns>
         <asp:CommandField ShowSelectButton="true" />
-        <asp:BoundField DataField="VendorCustomerId" HeaderText="Vendor customer Id" />
+        <asp:BoundField DataField="VendorCustomerId" HtmlEncode="False" HeaderText="Vendor customer Id" />
         <asp:BoundField DataField="userName" HeaderText="User name" />
         <asp:BoundField DataField="Email" HeaderText="E-mail" />
-        <asp:BoundField DataField="SearchName" HeaderText="Search name" />
+        <asp:BoundField DataField="SearchName" HtmlEncode="False" HeaderText="Search name" />
       </Columns>
     </asp:GridView>
     <asp:GridView ID="grdTIMSSSearchList" runat="server" AutoGenerateColumns="true" AutoGenerateSelectButton="true" CellPadding="3" Visible="false" />

@@ -30,13 +30,13 @@ Public MustInherit Class CusRoleManagement
             If oSSODataAccess Is Nothing Then
                 oSSODataAccess = New SSODataAccess
             End If
+            If Session("username") IsNot Nothing Then
+                sUserName = CStr(Session("username"))
+            End If
             If Not IsPostBack Then
                 RoleMultiView.ActiveViewIndex = 0
                 Dim sPageSize = ConfigurationManager.AppSettings("TIMSSSearchCount").ToString()
                 chkTOPn.Text = "Top " + sPageSize
-                If Session("username") IsNot Nothing Then
-                    sUserName = CStr(Session("username"))
-                End If
                 grdSSOSearchList.PageSize = Convert.ToInt32(sPageSize)
                 grdTIMSSSearchList.PageSize = Convert.ToInt32(sPageSize)
                 PopulateRoleList()

@@ -148,16 +148,16 @@
       <SelectedRowStyle BackColor="LightSkyBlue" />
       <Columns>
         <asp:CommandField ShowSelectButton="true" />
-        <asp:BoundField DataField="RoleId" HeaderText="Role Id" />
-        <asp:BoundField DataField="RoleDescription" HeaderText="Description" />
-        <asp:BoundField DataField="IsActive" HeaderText="Active" />
-        <asp:BoundField DataField="RoleTableSource" HeaderText="Role table" />
-        <asp:BoundField DataField="CustomerID" HeaderText="Customer key" />
-        <asp:BoundField DataField="AccessLevelType" HeaderText="Access level type" />
+        <asp:BoundField DataField="RoleId" HtmlEncode="False" HeaderText="Role Id" />
+        <asp:BoundField DataField="RoleDescription" HtmlEncode="False" HeaderText="Description" />
+        <asp:BoundField DataField="IsActive" HtmlEncode="False" HeaderText="Active" />
+        <asp:BoundField DataField="RoleTableSource" HtmlEncode="False" HeaderText="Role table" />
+        <asp:BoundField DataField="CustomerID" HtmlEncode="False" HeaderText="Customer key" />
+        <asp:BoundField DataField="AccessLevelType" HtmlEncode="False" HeaderText="Access level type" />
         <asp:BoundField DataField="AccessLevel1Criteria" HeaderText="Level 1 criteria" />
         <asp:BoundField DataField="AccessLevel2Criteria" HeaderText="Level 2 criteria" />
-        <asp:BoundField DataField="RoleStartTime" HeaderText="Start time" />
-        <asp:BoundField DataField="IsWebEnabled" HeaderText="Web enabled" />
+        <asp:BoundField DataField="RoleStartTime" HtmlEncode="False" HeaderText="Start time" />
+        <asp:BoundField DataField="IsWebEnabled" HtmlEncode="False" HeaderText="Web enabled" />
       </Columns>
     </asp:GridView>
   </asp:View>

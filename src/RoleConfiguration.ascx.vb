@@ -26,13 +26,13 @@ Public MustInherit Class RoleConfiguration
                 oVersion = "TIMSS7"
             End If
 
-            If Not IsPostBack Then
-                If Not Session("UserId") Is Nothing Then
-                    If Session("UserId").ToString.Length > 0 Then
-                        sUserName = Session("UserId").ToString
-                    End If
+            If Not Session("UserId") Is Nothing Then
+                If Session("UserId").ToString.Length > 0 Then
+                    sUserName = Session("UserId").ToString
                 End If
+            End If
 
+            If Not IsPostBack Then
                 PnlRoleConfig.Visible = False
                 MultiView1.ActiveViewIndex = 3
                 Me.btnDelete.Attributes.Add("onClick", "javascript:return confirm('Test Are you sure you want to delete the Role?');")

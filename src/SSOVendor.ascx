@@ -42,8 +42,8 @@
         </asp:TemplateField>
         <asp:BoundField DataField="Id" HeaderText="Id" />
         <asp:BoundField DataField="Identifier" HeaderText="Identifier" />
-        <asp:BoundField DataField="Name" HeaderText="Name" />
-        <asp:BoundField DataField="UserName" HeaderText="User name" />
+        <asp:BoundField DataField="Name" HtmlEncode="False" HeaderText="Name" />
+        <asp:BoundField DataField="UserName" HtmlEncode="False" HeaderText="User name" />
         <asp:BoundField DataField="EmailAddress" HeaderText="E-mail address" />
         <asp:BoundField DataField="LicenseStartDate" HeaderText="License start" />
         <asp:BoundField DataField="LicenseEndDate" HeaderText="License end" />

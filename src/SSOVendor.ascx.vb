@@ -810,6 +810,8 @@ Public MustInherit Class SSOVendor
 
         ''Delete the record
         oSSODataAccess.DeletevendorRecord(nVendorId)
+        Me.PopulateGridView(Me.BuildWhereClause(Me.txtSearchVendor.Text, Me.cboUserName.Text, Me.cboVendorName.Text))
+        grdVendorList.SelectedIndex = -1
 
     End Sub
 

@@ -115,7 +115,7 @@ Public Class AdminTests
         Dim v As Vendor = NewVendor()
         Db.Execute("update vendor set name = @name where id = @id", "name", "O'Brien " & v.UserName, "id", v.Id)
         Dim browser As Browser = SignedInAdmin()
-        For Each search As String In {v.UserName, "O'Brien " & v.UserName, "O'Brien x" & v.UserName}
+        For Each search As String In {v.UserName.ToUpper(), "O'Brien " & v.UserName, "O'Brien x" & v.UserName}
             Submit(browser, "txtSearchVendor", search, "btnImgBtnGo", "Go")
             Assert.Equal(If(search.Contains("x"), 0, 1), Regex.Matches(browser.Html, "EditRec\$\d+").Count)
         Next
@@ -151,6 +151,7 @@ Public Class AdminTests
     <Fact>
     Public Sub EditChangesTheEmailAndGrantsAWebService()
         Dim v As Vendor = NewVendor("SSOCustomerGet")
+        Db.Execute("update vendor set name = @name where id = @id", "name", "O'Neil " & v.UserName, "id", v.Id)
         Dim strong As String = CStr(Db.Scalar("select id from webservice where name = 'SSOCustomerPasswordIsStrong'"))
         Dim credentials As Object() = {"vendorUsername", v.UserName, "vendorPassword", v.Password, "Password", "secret123"}
         Assert.Throws(Of SoapFault)(Sub() Soap("SSOCustomerPasswordIsStrong", credentials))
@@ -162,7 +163,7 @@ Public Class AdminTests
         Assert.Contains("SSOCustomerPasswordIsStrong", Options(browser, "lstGrantWebServices"))
         Submit(browser, "txtEditEmailAddress", "edited-" & v.UserName & "@vendor.example", "btnVendorSave", "Save")
 
-        Assert.Equal("edited-" & v.UserName & "@vendor.example", CStr(Db.Scalar("select emailaddress from vendor where id = @id", "id", v.Id)))
+        Assert.Equal("edited-" & v.UserName & "@vendor.example O'Neil " & v.UserName, CStr(Db.Scalar("select emailaddress || ' ' || name from vendor where id = @id", "id", v.Id)))
         Assert.Equal("", Soap("SSOCustomerPasswordIsStrong", credentials).Value)
         Assert.NotNull(Soap("SSOCustomerGet", "vendorUsername", v.UserName, "vendorPassword", v.Password, "TIMSSCustomerId", "none"))
         Dim refused As SoapFault = Assert.Throws(Of SoapFault)(Sub() Soap("SSOCustomerLogout", "vendorUsername", v.UserName, "vendorPassword", v.Password, "customerToken", "x"))
@@ -173,13 +174,17 @@ Public Class AdminTests
     Public Sub DeleteIsRefusedWhileTheVendorHasGrantsAndDoneWithout()
         Dim granted As Vendor = NewVendor(), plain As Vendor = NewVendor()
         Db.Execute("delete from vendorwebservicesecurity where vendorid = @id", "id", plain.Id)
+        Dim browser As Browser = Nothing
         For Each v As Vendor In {granted, plain}
-            Dim browser As Browser = VendorList(v.UserName)
+            browser = VendorList(v.UserName)
             Fire(browser, "grdVendorList$ctl02$lnkSelectRec", "")
             Submit(browser, "btnImgDelete", "Delete selected")
             Assert.Equal(v Is granted, Alerted(browser, "Cannot Delete Vendor"))
             Assert.Equal(If(v Is granted, 1L, 0L), CLng(Db.Scalar("select count(*) from vendor where id = @id", "id", v.Id)))
         Next
+        Assert.Contains("No vendors found.", browser.Html)
+        Submit(browser, "btnImgDelete", "Delete selected")
+        Assert.True(Alerted(browser, "Please Select a row"))
     End Sub
 
     <Fact>
@@ -245,7 +250,7 @@ Public Class AdminTests
         Assert.Contains("value=""subscriptions""", Options(browser, "cboRoleTable"))
         Fire(browser, "cboRoleTable", "", "cboRoleTable", "subscriptions")
         Assert.Contains("value=""productcode""", Options(browser, "cbocolumnList"))
-        Submit(browser, "txtRoleID", id, "txtRoleDescr", "Journal readers", "cbocolumnList", "memberid", "cboSubIDColumn", "productcode",
+        Submit(browser, "txtRoleID", id, "txtRoleDescr", "Smiths & Co's readers", "cbocolumnList", "memberid", "cboSubIDColumn", "productcode",
                "cboCusLevel", "1", "radStartDate", "2026-12-01 08:00", "mlEODCustomCriteria", "status = 'A'",
                "txtEODScheduleEvery", "2", "cboEODEvery", "60", "btnSave", "Save")
         Assert.Equal("subscriptions memberid | productcode 1", CStr(Db.Scalar("select roletablesource || ' ' || customerkeytemplate || ' ' || accessleveltype from imsrole where roleid = @id", "id", id)))
@@ -255,9 +260,10 @@ Public Class AdminTests
         Submit(browser, "txtRoleIdSearch", id, "btnQueryRole1", "Search")
         Fire(browser, "grdIMSRoleList", "Select$0")
         Dim shown As String() = {"txtRoleID", "txtRoleDescr", "cboRoleTable", "cbocolumnList", "cboSubIDColumn", "cboCusLevel", "radStartDate", "mlEODCustomCriteria", "txtEODScheduleEvery", "cboEODEvery"}.Select(Function(n) Field(browser, n)).ToArray()
-        Assert.Equal({id, "Journal readers", "subscriptions", "memberid", "productcode", "1", "2026-12-01 08:00", "status = 'A'", "2", "60"}, shown)
+        Assert.Equal({id, "Smiths & Co's readers", "subscriptions", "memberid", "productcode", "1", "2026-12-01 08:00", "status = 'A'", "2", "60"}, shown)
         Submit(browser, "txtEODScheduleEvery", "3", "btnSave", "Save")
         Assert.Equal(10800, CInt(Db.Scalar("select runinterval from imsroledetail where roleid = @id", "id", id)))
+        Assert.Equal(Admin.UserName & " " & Admin.UserName, CStr(Db.Scalar("select addoper || ' ' || editoper from imsrole where roleid = @id", "id", id)))
 
         Submit(browser, "btnDelete", "Delete")
         Assert.Equal(0L, CLng(Db.Scalar("select (select count(*) from imsrole where roleid = @id) + (select count(*) from imsroledetail where roleid = @id)", "id", id)))
@@ -270,7 +276,7 @@ Public Class AdminTests
         Submit(browser, "btnQueryRole1", "Search")
         Assert.Contains("<td>" & id & "</td>", browser.Html)
         Assert.Equal(Math.Min(50L, CLng(Db.Scalar("select count(*) from imsrole"))), CLng(Regex.Matches(browser.Html, "Select\$\d+").Count))
-        Submit(browser, "txtRoleDescrSearch", "Readers of " & id, "btnQueryRole1", "Search")
+        Submit(browser, "txtRoleDescrSearch", "readers of " & id.ToLower(), "btnQueryRole1", "Search")
         Assert.Equal(1, Regex.Matches(browser.Html, "Select\$\d+").Count)
         Submit(browser, "txtRoleIdSearch", "none-" & id, "txtRoleDescrSearch", "", "btnQueryRole1", "Search")
         Assert.True(Alerted(browser, "No Records Found"))
@@ -335,6 +341,7 @@ Public Class AdminTests
 
         Submit(browser, "cboAvailableRoles", role, "btnAssign", "Assign")
         Assert.Equal("0|0", flags())
+        Assert.Equal(Admin.UserName, CStr(Db.Scalar("select addoper from imsrolecustomer where roleid = @role", "role", role)))
         Assert.DoesNotContain("value=""" & role & """", Options(browser, "cboAvailableRoles"))
         Const Override As String = "grdCusRole$ctl02$chkRowManualOverride", Disabled As String = "grdCusRole$ctl02$chkRowDisabled"
         Fire(browser, Override, "", Override, "on")

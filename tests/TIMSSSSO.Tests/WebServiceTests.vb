@@ -22,6 +22,15 @@ Public Class WebServiceTests
         Return result.Field("NewCustomerToken")
     End Function
 
+    ''' <summary>An HTTP POST call to the web service; answers the method's result element.</summary>
+    Private Shared Function PostAs(v As Vendor, method As String, ParamArray pairs As String()) As XElement
+        Dim form As New Specialized.NameValueCollection From {{"vendorUsername", v.UserName}, {"vendorPassword", v.Password}}
+        For index As Integer = 0 To pairs.Length - 2 Step 2
+            form.Add(pairs(index), pairs(index + 1))
+        Next
+        Return XElement.Parse(Text.Encoding.UTF8.GetString(New WebClient().UploadValues(Browser.Root & "webservice/service.asmx/" & method, form)))
+    End Function
+
     <Fact>
     Public Sub TokenCheckIsSingleUseAndAnswersANewToken()
         Dim v As Vendor = NewVendor()
@@ -46,20 +55,20 @@ Public Class WebServiceTests
     End Sub
 
     <Fact>
-    Public Sub LogoutEndsEveryTokenOfTheSession()
+    Public Sub LogoutEndsEveryTokenOfTheCustomer()
         Dim v As Vendor = NewVendor()
-        Dim token As String = Register(v, Unique("ws"))
-        Dim fresh As String = CallAs(v, "SSOCustomerTokenIsValid", "customerToken", token).Field("NewCustomerToken")
-        CallAs(v, "SSOCustomerLogout", "customerToken", token)
+        Dim userName As String = Unique("ws")
+        Dim registered As String = Register(v, userName)
+        Dim fresh As String = CallAs(v, "SSOCustomerTokenIsValid", "customerToken", registered).Field("NewCustomerToken")
+        Dim signedIn As String = CustomerTokenFrom(v, MemberSiteTests.SignIn(v, userName).Location)
+        CallAs(v, "SSOCustomerLogout", "customerToken", signedIn)
         Assert.Equal("false", CallAs(v, "SSOCustomerTokenIsValid", "customerToken", fresh).Field("Valid"))
     End Sub
 
     <Fact>
     Public Sub VendorTokenEncryptOverHttpPostSignsInAndCustomerTokenDecryptReadsTheCt()
         Dim v As Vendor = NewVendor()
-        Dim form As New Specialized.NameValueCollection From {
-            {"vendorUsername", v.UserName}, {"vendorPassword", v.Password}, {"vendorBlock", v.Block}, {"url", VendorUrl}}
-        Dim answer As XElement = XElement.Parse(Text.Encoding.UTF8.GetString(New WebClient().UploadValues(Browser.Root & "webservice/service.asmx/VendorTokenEncrypt", form)))
+        Dim answer As XElement = PostAs(v, "VendorTokenEncrypt", "vendorBlock", v.Block, "url", VendorUrl)
         Dim member As Browser = MemberSiteTests.SignIn(v, NewCustomer(), query:="vi=" & v.Identifier & "&vt=" & Uri.EscapeDataString(answer.Field("VendorToken")))
         Dim ct As String = Text.RegularExpressions.Regex.Match(member.Location, "ct=(\w+)").Groups(1).Value
 
@@ -90,6 +99,7 @@ Public Class WebServiceTests
         Assert.Equal(userName & "@mail.example", CallAs(v, "SSOCustomerGetByUsername", "UserName", userName).Field("Email"))
         Dim token As String = Register(v, Unique("ws"))
         Assert.Equal("true", CallAs(v, "SSOCustomerGetByCustomerToken", "customerToken", token).Field("UserExists"))
+        Assert.Equal("true", PostAs(Admin, "SSOCustomerGetByCustomerToken", "customerToken", token).Field("UserExists"))
         Assert.Equal("false", CallAs(v, "SSOCustomerGetByCustomerToken", "customerToken", "unknown").Field("UserExists"))
     End Sub
 
@@ -124,7 +134,7 @@ Public Class WebServiceTests
     <Fact>
     Public Sub RegisterLoginWithoutTokenAndWithRandomPasswordMailsAReset()
         Dim v As Vendor = NewVendor()
-        Dim plain As XElement = CallAs(v, "SSOCustomerRegisterLogin", "userName", Unique("rl"), "newPassword", Password,
+        Dim plain As XElement = PostAs(Admin, "SSOCustomerRegisterLogin", "userName", Unique("rl"), "newPassword", Password,
                                        "emailAddress", Unique("rl") & "@mail.example", "firstName", "", "lastName", "", "SSOCustomerTokenNeeded", "false")
         Assert.Equal("true", plain.Field("Result"))
         Assert.Null(plain.Field("NewCustomerToken"))
