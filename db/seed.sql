@@ -35,7 +35,10 @@ INSERT INTO webservice (id, name) VALUES
     (30, 'VendorTokenEncrypt'),
     (31, 'SSOCustomerGetByCustomerToken'),
     (32, 'SSOCustomerRegisterLogin'),
-    (33, 'SSOCustomerRegisterWithRandomPassword');
+    (33, 'SSOCustomerRegisterWithRandomPassword'),
+    (34, 'CustomerAuthenticateAndGetId'),
+    (35, 'CustomerAuthenticateAndGetCustomerInfo'),
+    (36, 'CustomerAuthenticateAndGetVendorCustomerId');
 
 INSERT INTO vendor (id, name, identifier, username, password, block, addoper, adddate, istimssvendor, isadminvendor, emailaddress)
 VALUES (1, 'Administrator', 1, 'admin', upper(md5(random()::text)), upper(md5(random()::text)), 'SETUP', now(), true, true, 'ssoadmin@sso.example');

@@ -351,7 +351,7 @@ Public Class service
 
         Dim result As New AuthorizeAccessResult
 
-        result.Result = TIMSSSSO.Business.Vendor.AuthorizeAccess(theVendorUsername, webServiceUri)
+        result.Result = TIMSSSSO.Business.Vendor.AuthenticateAndAuthorizeAccess(theVendorUsername, theVendorPassword, webServiceUri)
 
         Return result
 
@@ -1064,7 +1064,7 @@ Public Class service
 
         If IsModelAssociation(vendorUsername) Then Return CustomerAuthenticateAndGetVendorCustomerId(vendorUsername, vendorPassword, customerUserName, customerPassword)
 
-        If (Business.Vendor.Authenticate(vendorUsername, vendorPassword)) Then
+        If (Business.Vendor.AuthenticateAndAuthorizeAccess(vendorUsername, vendorPassword, GetWS_Url("/CustomerAuthenticateAndGetId"))) Then
 
             tmpAthAuthenticateResult = Business.Customer.AuthenticateAndGetId(vendorUsername, vendorPassword, customerUserName, customerPassword)
 
@@ -1127,7 +1127,7 @@ Public Class service
 
         If IsModelAssociation(vendorUsername) Then Return CustomerAuthenticateAndGetVendorCustomerId(vendorUsername, vendorPassword, customerUserName, customerPassword)
 
-        If (Business.Vendor.Authenticate(vendorUsername, vendorPassword)) Then
+        If (Business.Vendor.AuthenticateAndAuthorizeAccess(vendorUsername, vendorPassword, GetWS_Url("/CustomerAuthenticateAndGetCustomerInfo"))) Then
 
             tmpAthAuthenticateResult = Business.Customer.AuthenticateAndGetCustomerInfo(vendorUsername, vendorPassword, customerUserName, customerPassword, calledFrom)
 
@@ -1185,7 +1185,7 @@ Public Class service
         Dim VendorCustomerId As String = String.Empty
 
 
-        If (Business.Vendor.Authenticate(vendorUsername, vendorPassword)) Then
+        If (Business.Vendor.AuthenticateAndAuthorizeAccess(vendorUsername, vendorPassword, GetWS_Url("/CustomerAuthenticateAndGetVendorCustomerId"))) Then
 
             tmpAthAuthenticateResult = Business.Customer.AuthenticateAndGetId(vendorUsername, vendorPassword, customerUserName, customerPassword)
 
@@ -1263,6 +1263,10 @@ Public Class service
 
         Dim customer As New Business.Customer
         customer.LoadByTIMSSCustomerId(TimssCustomerId)
+        If customer.Email IsNot Nothing AndAlso String.Compare(customer.Email, oldEmailAddress, True) <> 0 Then
+            result.Errors = New String() {"Customer E-mail doesnt exist."}
+            Return result
+        End If
 
         If Business.Customer.UpdateEmail(customer.UserName, newEmailAddress, vendor.Name, errorText) Then
             result.Result = True

@@ -82,6 +82,10 @@ Public Class WebServiceTests
         Dim v As Vendor = NewVendor("AuthorizeAccess", "SSOCustomerGet")
         Assert.Equal("true", CallAs(v, "AuthorizeAccess", "theVendorUsername", v.UserName, "theVendorPassword", v.Password, "webServiceUri", "SSOCustomerGet").Field("Result"))
         Assert.Equal("false", CallAs(v, "AuthorizeAccess", "theVendorUsername", v.UserName, "theVendorPassword", v.Password, "webServiceUri", "SSOCustomerLogout").Field("Result"))
+        Assert.Equal("false", CallAs(v, "AuthorizeAccess", "theVendorUsername", v.UserName, "theVendorPassword", "wrong", "webServiceUri", "SSOCustomerGet").Field("Result"))
+        For Each method As String In {"CustomerAuthenticateAndGetId", "CustomerAuthenticateAndGetCustomerInfo", "CustomerAuthenticateAndGetVendorCustomerId"}
+            Assert.Equal("Vendor Authentication Failed", CallAs(v, method, "customerUserName", "x", "customerPassword", "y").Field("Errors"))
+        Next
         Dim refused As SoapFault = Assert.Throws(Of SoapFault)(Sub() CallAs(v, "SSOCustomerLogout", "customerToken", "x"))
         Assert.Contains("Access denied", refused.Message)
         Assert.Throws(Of SoapFault)(Sub() Soap("SSOCustomerGet", "vendorUsername", v.UserName, "vendorPassword", "wrong", "TIMSSCustomerId", "x"))
