@@ -25,14 +25,13 @@ Public Class ForgotPasswordResetComplete
     Dim resetPasswordIdentifier As String = Nothing
 
     ''' <summary>
-    ''' All four query values must be present; a missing key returns Nothing and the ToString call
-    ''' throws.
+    ''' A missing query value reads as empty.
     ''' </summary>
     Private Sub Page_Load(sender As Object, e As System.EventArgs) Handles Me.Load
-        customerEmailAddress = Request.QueryString("e").ToString()
-        resetPasswordIdentifier = Request.QueryString("p").ToString()
+        customerEmailAddress = Request.QueryString("e")
+        resetPasswordIdentifier = Request.QueryString("p")
         ' With vi=12 and vt=abc this gives "?vi=12&vt=abc", which the login link carries forward.
-        vendorInfo = "?vi=" & Request.QueryString("vi").ToString() + "&vt=" + Request.QueryString("vt").ToString()
+        vendorInfo = "?vi=" & Request.QueryString("vi") + "&vt=" + Request.QueryString("vt")
         LoginHyperLink.NavigateUrl = "login.aspx" & vendorInfo
     End Sub
 

@@ -136,7 +136,7 @@ Public Class LoginUserBase
     Public Overridable Function LoadbyUserNameAndLogin(ByVal emailAddress As String, ByVal userName As String, ByVal rememberMe As Boolean) As Boolean
         Dim ssoCustomer As New Business.Customer
         ssoCustomer.Load(userName)
-        If Not ssoCustomer.Email.ToLower.Equals(emailAddress) Then
+        If Not ssoCustomer.Email.ToLower.Equals(emailAddress.ToLower) Then
             Return False
         End If
         Return LoginCustomer(ssoCustomer, rememberMe, False)

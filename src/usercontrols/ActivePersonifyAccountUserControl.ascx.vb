@@ -95,7 +95,7 @@ Partial Public Class ActivePersonifyAccountUserControl
                     Dim Encrypt As String = Encryption.Encrypt(strActiveCustomer)
                     Encrypt = Replace(Server.UrlEncode(Encrypt), "", "+")
 
-                    Redirect("Register.aspx?" & Request.QueryString.ToString & "&CID=" & Encrypt)
+                    Redirect("Register.aspx?" & GetParseQueryString() & "&CID=" & Encrypt)
                 End If
             Else
                 InstructionLabel.Visible = False
@@ -120,7 +120,7 @@ Partial Public Class ActivePersonifyAccountUserControl
             Dim queryArray() As String = Request.QueryString.ToString.Split("&"c)
 
             For index As Integer = 0 To queryArray.Length - 1
-                If queryArray(index).StartsWith("CID") = False Then
+                If queryArray(index).StartsWith("CID=", StringComparison.OrdinalIgnoreCase) = False Then
                     If Not String.IsNullOrEmpty(strSQuery) Then
                         strSQuery = strSQuery & "&" & queryArray(index)
                     Else

@@ -73,7 +73,7 @@ Public Class RegisterUserControl
             queryStrings = Request.QueryString.ToString().Split("&"c)
             For index As Integer = 0 To queryStrings.Length - 1
                 Dim nonCIDQueryString As String = queryStrings(index)
-                If Not nonCIDQueryString.StartsWith("CID") Then
+                If Not nonCIDQueryString.StartsWith("CID=", StringComparison.OrdinalIgnoreCase) Then
                     If Not String.IsNullOrEmpty(parseQueryString) Then
                         parseQueryString &= "&" & nonCIDQueryString
                     Else

@@ -155,13 +155,14 @@ Public Class MemberSiteTests
         Dim v As Vendor = NewVendor()
         Db.Execute("delete from customer where id in (select customerid from vendorcustomer where vendorcustomerid = 'M1003')")
         Dim browser As New Browser()
-        browser.Get("ActiveAccount.aspx?" & VendorQuery(v))
+        browser.Get("ActiveAccount.aspx?" & VendorQuery(v) & "&CID=stale")
         Assert.Contains("lblError", Activate(browser, "M1003", "Smith", "60601"))
 
         Activate(browser, "M1003", "brown", "60601")
         Assert.Contains("Register.aspx?" & VendorQuery(v) & "&CID=", browser.Location)
+        Assert.DoesNotContain("stale", browser.Location)
         Dim cancel As New Browser()
-        cancel.Get(browser.Location)
+        cancel.Get(browser.Location.Replace("&CID=", "&cid="))
         cancel.Post(Form("RegisterUserControl1$CancelButton", "Cancel"))
         Assert.Equal(Browser.Root & "Login.aspx?" & VendorQuery(v), cancel.Location)
 
@@ -221,6 +222,7 @@ Public Class MemberSiteTests
         reset("newpass123", "newpass123")
         Assert.StartsWith(Browser.Root & "ForgotPasswordResetComplete.aspx?e=", page.Location)
         Assert.Contains("login.aspx?vi=" & v.Identifier & "&amp;vt=", page.Follow())
+        Assert.Contains("login.aspx?vi=&amp;vt=", New Browser().Get("ForgotPasswordResetComplete.aspx?e=a%40mail.example&p=1"))
         Assert.False(Customer.Authenticate(userName, Fixture.Password))
         Assert.True(Customer.Authenticate(userName, "newpass123"))
 
@@ -265,8 +267,8 @@ Public Class MemberSiteTests
     Public Sub ApplicationErrorIsLogged()
         Dim before As Long = CLng(Db.Scalar("select count(*) from logmessage where code = 'GENERAL'"))
         Dim browser As New Browser()
-        browser.Get("ForgotPasswordResetComplete.aspx")
-        Assert.Equal(HttpStatusCode.InternalServerError, browser.Status)
+        browser.Get("NoSuchPage.aspx")
+        Assert.Equal(HttpStatusCode.NotFound, browser.Status)
         Assert.True(CLng(Db.Scalar("select count(*) from logmessage where code = 'GENERAL'")) > before)
     End Sub
 
