@@ -111,7 +111,8 @@ Public MustInherit Class CusRoleManagement
                 GetAvailableRoles(txtCustomerId.Text)
             End If
         Catch ex As Exception
-
+            sInformationMessage = "<script>alert('" + HttpUtility.JavaScriptStringEncode(ex.Message) + "');</Script>"
+            Page.ClientScript.RegisterClientScriptBlock(Me.GetType, "Information", sInformationMessage)
         End Try
     End Sub
 
@@ -144,7 +145,7 @@ Public MustInherit Class CusRoleManagement
 
 
         Catch ex As Exception
-            sInformationMessage = "<script>alert('" + Err.ToString() + "');</Script>"
+            sInformationMessage = "<script>alert('" + HttpUtility.JavaScriptStringEncode(ex.Message) + "');</Script>"
             Page.ClientScript.RegisterClientScriptBlock(Me.GetType, "Information", sInformationMessage)
         End Try
     End Sub
@@ -157,7 +158,7 @@ Public MustInherit Class CusRoleManagement
             oSSODataAccess.UpdateCusRoleDisabled((DirectCast(sender, CheckBox)).ToolTip, oSSODataAccess.GetCustomerId(txtCustomerId.Text), (DirectCast(sender, CheckBox)).Checked, sUserName)
 
         Catch ex As Exception
-            sInformationMessage = "<script>alert('" + Err.ToString() + "');</Script>"
+            sInformationMessage = "<script>alert('" + HttpUtility.JavaScriptStringEncode(ex.Message) + "');</Script>"
             Page.ClientScript.RegisterClientScriptBlock(Me.GetType, "Information", sInformationMessage)
         End Try
 
@@ -195,6 +196,7 @@ Public MustInherit Class CusRoleManagement
             End If
 
         Catch ex As Exception
+            ShowPopupMessage("Error: " & HttpUtility.HtmlEncode(ex.Message), False)
         End Try
 
 
@@ -349,6 +351,7 @@ Public MustInherit Class CusRoleManagement
         Catch ex As Exception
             sInformationMessage = "<script>alert('" + HttpUtility.JavaScriptStringEncode(ex.ToString()) + "');</Script>"
             Page.ClientScript.RegisterClientScriptBlock(Me.GetType, "Information", sInformationMessage)
+            Return False
         End Try
         Return True
 
@@ -380,7 +383,7 @@ Public MustInherit Class CusRoleManagement
         sFromTable = "(select IRC.RoleId, VC.VendorCustomerId, VC.customerId, C.userName, C.Email, IRC.SearchName, IRC.Disabled, IRC.Manualoverride  from VendorCustomer VC, Customer C left join IMSRoleCustomer IRC  on C.id = IRC.customerId where VC.customerid = C.id )"
 
         If sRecCount = "COUNT" Then
-            SQLquery = "Select count(*) as COUNT from " + sFromTable + "IMSView where 1=1 "
+            SQLquery = "Select count(*) as COUNT from (select Distinct VendorCustomerId, customerId, userName, Email, SearchName from " + sFromTable + "IMSView where 1=1 "
         ElseIf chkTOPn.Checked Then
             SQLquery = "select Distinct " + chkTOPn.Text + " VendorCustomerId, customerId, userName, Email, SearchName from " + sFromTable + " IMSView  where 1=1 "
         Else
@@ -417,6 +420,8 @@ Public MustInherit Class CusRoleManagement
         End If
         If sRecCount <> "COUNT" Then
             SQLquery = SQLquery + " order by IMSView.SearchName asc"
+        Else
+            SQLquery = SQLquery + ") IMSCount"
 
         End If
 

@@ -24,7 +24,7 @@
     <tr><td><asp:Label ID="lblSubID" runat="server" AssociatedControlID="cboSubIDColumn" Text="Sub-customer Id column" Visible="false" /></td>
         <td><asp:DropDownList ID="cboSubIDColumn" runat="server" DataTextField="column_name" DataValueField="column_name" Visible="false" /></td></tr>
     <tr><td><asp:Label ID="lblCusLevel" runat="server" AssociatedControlID="cboCusLevel" Text="Access level type" /></td>
-        <td><asp:DropDownList ID="cboCusLevel" runat="server" DataValueField="AccessLevelType">
+        <td><asp:DropDownList ID="cboCusLevel" runat="server">
               <asp:ListItem Value="0" Text="0" />
               <asp:ListItem Value="1" Text="1" />
               <asp:ListItem Value="2" Text="2" />

@@ -157,7 +157,7 @@ Public MustInherit Class RoleConfiguration
     Private Function ValidateRequiredFields(ByVal sType As String) As Boolean
         Dim sMessage As String
         If sType = "EOD" Then
-            If (Me.txtRoleID.Text = "" OrElse Me.cboRoleTable.SelectedValue = "" OrElse Me.cbocolumnList.SelectedValue = "" OrElse Me.cboCusLevel.DataValueField = "" OrElse Not Me.radStartDate.SelectedDate.HasValue OrElse Me.mlEODCustomCriteria.Text = "" OrElse Me.txtEODScheduleEvery.Text = "") Or (Me.cboSubIDColumn.SelectedValue = "" And oVersion <> "5") Then
+            If (Me.txtRoleID.Text = "" OrElse Me.cboRoleTable.SelectedValue = "" OrElse Me.cbocolumnList.SelectedValue = "" OrElse Me.cboCusLevel.SelectedValue = "" OrElse Not Me.radStartDate.SelectedDate.HasValue OrElse Me.mlEODCustomCriteria.Text = "" OrElse Me.txtEODScheduleEvery.Text = "") Or (Me.cboSubIDColumn.SelectedValue = "" And oVersion <> "5") Then
                 If oVersion = "5" Then
                     sMessage = "<script>alert('Following Fields are required:\n- " & Me.lblRoleID.Text & "\n- " & Me.lblRoleTable.Text & "\n- " & Me.lbCusColID.Text & "\n- " & Me.lblCusLevel.Text & "\n- " & Me.lblRoleStartTime.Text & "\n- " & Me.lblEODCustomCriteria.Text & "\n- " & Me.lblEODScheuduleEvery.Text & "');</Script>"
                 Else
@@ -334,7 +334,7 @@ Public MustInherit Class RoleConfiguration
             If oSSODataAccess.IsRecordExist("Select UpdateType from IMSRoleDetail where RoleId = '" & EscapeSqlText(Me.txtRoleID.Text) & "' and UpdateType = 'E'") Then
                 If Not ValidateRequiredFields("EOD") Then Return False
                 If Not CheckQuery("EOD", "SAVE") Then
-                    Return True
+                    Return False
                 End If
 
                 If oSSODataAccess.UpdateIMSRole(Me.txtRoleID.Text, Me.txtRoleDescr.Text, Me.chkIsActive.Checked, _
@@ -423,6 +423,7 @@ Public MustInherit Class RoleConfiguration
                                                 sUserName, "E", _
                                                 Me.chkEODIsActive.Checked, Me.mlEODCustomCriteria.Text, _
                                                 Convert.ToInt32(ConvertScheduleTime(False, Me.txtEODScheduleEvery.Text, "E"))) Then
+                Me.lblMode.Text = "Edit"
 
                 If Not String.IsNullOrEmpty(Me.mlIncCustomCriteria.Text) AndAlso ValidateRequiredFields("INC") Then
                     If Not CheckQuery("INC", "SAVE") Then
@@ -580,7 +581,7 @@ Public MustInherit Class RoleConfiguration
             Me.cboStartMinutes.SelectedValue = nMinute.ToString
             Return Me.txtStartDate.Text
         ElseIf sProcess = "Build" Then
-            Dim dateTimeLocal As String = (nYear.ToString & "-" & nMonth.ToString & "-" & nDay.ToString & " " & Me.cboStartHours.DataValueField & ":" & Me.cboStartMinutes.DataValueField)
+            Dim dateTimeLocal As String = (nYear.ToString & "-" & nMonth.ToString & "-" & nDay.ToString & " " & Me.cboStartHours.SelectedValue & ":" & Me.cboStartMinutes.SelectedValue)
             Return dateTimeLocal
         Else
             Return ""
@@ -889,6 +890,7 @@ Public MustInherit Class RoleConfiguration
             Dim nRecordCount As Integer = oSSODataAccess.DeleteIMSRole(sRoleID)
             Return nRecordCount
         Catch ex As Exception
+            ShowPopupMessage("Error: " & System.Web.HttpUtility.HtmlEncode(ex.Message), False)
         End Try
     End Function
 

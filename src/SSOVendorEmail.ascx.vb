@@ -38,14 +38,15 @@ Partial Public MustInherit Class SSOVendorEmail
 
     Private Sub btnSend_Click(sender As Object, e As EventArgs) Handles btnSend.Click
         Dim to_email As String
-        Dim mailclient As New System.Net.Mail.SmtpClient
-        to_email = oSSODataAccess.GetEmailAddress()
-        to_email = to_email.Trim()
-        If to_email = "" OrElse to_email Is Nothing Then
-            to_email = "ssoadmin@vendor.example"
-        End If
-        mailclient.Host = System.Configuration.ConfigurationManager.AppSettings.Item("EmailServer")
-        mailclient.Send(to_email, txtTo.Text, txtSubject.Text, txtMessage.Text)
+        Using mailclient As New System.Net.Mail.SmtpClient
+            to_email = oSSODataAccess.GetEmailAddress()
+            to_email = Trim(to_email)
+            If to_email = "" OrElse to_email Is Nothing Then
+                to_email = "ssoadmin@vendor.example"
+            End If
+            mailclient.Host = System.Configuration.ConfigurationManager.AppSettings.Item("EmailServer")
+            mailclient.Send(to_email, txtTo.Text, txtSubject.Text, txtMessage.Text)
+        End Using
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click

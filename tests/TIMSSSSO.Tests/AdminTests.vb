@@ -270,6 +270,21 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub NewRoleWhoseInclusionQueryFailsIsStoredAndSavedAgainAsAnEdit()
+        Dim id As String = Unique("ARole")
+        Roles.Add(id)
+        Dim browser As Browser = NewRoleScreen()
+        Fire(browser, "cboRoleTable", "", "cboRoleTable", "subscriptions")
+        Submit(browser, "txtRoleID", id, "txtRoleDescr", "Inclusion", "cbocolumnList", "memberid", "cboSubIDColumn", "productcode",
+               "radStartDate", "2026-12-01 08:00", "mlEODCustomCriteria", "status = 'A'", "txtEODScheduleEvery", "1", "btnInclusion", "Inclusion")
+        Submit(browser, "mlIncCustomCriteria", "nosuchcolumn = 1", "txtIncScheduleEvery", "1", "btnINCSave", "Save role")
+        Assert.Contains("column &quot;nosuchcolumn&quot; does not exist", browser.Html)
+        Submit(browser, "mlIncCustomCriteria", "status = 'B'", "btnINCSave", "Save role")
+        Assert.False(Alerted(browser, "Role Id: " & id & "already Exists."))
+        Assert.Equal("status = 'B'", CStr(Db.Scalar("select sqlcriteria from imsroledetail where roleid = @id and updatetype = 'I'", "id", id)))
+    End Sub
+
+    <Fact>
     Public Sub RoleSearchListsAllRolesFindsByDescriptionOrAlertsNoRecords()
         Dim id As String = NewRole()
         Dim browser As Browser = SignedInAdmin("3")
