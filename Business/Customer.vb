@@ -10,7 +10,7 @@ Imports System.Xml
 Public Class Customer
 
     ''' <summary>One answer of an authentication: the login result and one of the customer's vendor identifiers.</summary>
-    Public Class clsAutheAuthenticateAndGetIdResult
+    Public Class clsAuthenticateAndGetIdResult
         Public Property LoginSuccessful As Boolean
         Public Property ErrorMessage As String
         Public Property IsTimssVendor As Boolean
@@ -232,43 +232,43 @@ Public Class Customer
     End Sub
 
     ''' <summary>The site's own sign-in: one result, and the attempt is recorded.</summary>
-    Public Shared Function SSOCustomerAuthenticate(userName As String, password As String, calledFrom As String) As List(Of clsAutheAuthenticateAndGetIdResult)
+    Public Shared Function SSOCustomerAuthenticate(userName As String, password As String, calledFrom As String) As List(Of clsAuthenticateAndGetIdResult)
         Dim errorMessage As String = Nothing
         Dim customerId As Integer? = CheckLogin(userName, password, errorMessage)
         RecordLogin(customerId, userName, Nothing, calledFrom)
-        Return New List(Of clsAutheAuthenticateAndGetIdResult) From {
-            New clsAutheAuthenticateAndGetIdResult With {.LoginSuccessful = customerId.HasValue, .ErrorMessage = errorMessage}}
+        Return New List(Of clsAuthenticateAndGetIdResult) From {
+            New clsAuthenticateAndGetIdResult With {.LoginSuccessful = customerId.HasValue, .ErrorMessage = errorMessage}}
     End Function
 
     ''' <summary>One successful result per vendor identifier of the customer (one without any when it has none).</summary>
-    Private Shared Function VendorResults(customerId As Integer) As List(Of clsAutheAuthenticateAndGetIdResult)
-        Dim results As New List(Of clsAutheAuthenticateAndGetIdResult)
+    Private Shared Function VendorResults(customerId As Integer) As List(Of clsAuthenticateAndGetIdResult)
+        Dim results As New List(Of clsAuthenticateAndGetIdResult)
         For Each row As DataRow In Db.Query("select v.istimssvendor, vc.vendorcustomerid, v.username from vendorcustomer vc join vendor v on v.id = vc.vendorid " &
                                             "where vc.customerid = @customerid order by v.istimssvendor desc, v.id", "customerid", customerId).Rows
-            results.Add(New clsAutheAuthenticateAndGetIdResult With {.LoginSuccessful = True, .IsTimssVendor = CBool(row(0)),
+            results.Add(New clsAuthenticateAndGetIdResult With {.LoginSuccessful = True, .IsTimssVendor = CBool(row(0)),
                                                                      .VendorCustomerId = CStr(row(1)), .VendorUserName = CStr(row(2))})
         Next
-        If results.Count = 0 Then results.Add(New clsAutheAuthenticateAndGetIdResult With {.LoginSuccessful = True})
+        If results.Count = 0 Then results.Add(New clsAuthenticateAndGetIdResult With {.LoginSuccessful = True})
         Return results
     End Function
 
     ''' <summary>An empty list when the vendor or the customer credentials are wrong.</summary>
-    Public Shared Function AuthenticateAndGetId(vendorUserName As String, vendorPassword As String, userName As String, password As String) As List(Of clsAutheAuthenticateAndGetIdResult)
+    Public Shared Function AuthenticateAndGetId(vendorUserName As String, vendorPassword As String, userName As String, password As String) As List(Of clsAuthenticateAndGetIdResult)
         Dim customerId As Integer? = Nothing
         If Vendor.Authenticate(vendorUserName, vendorPassword) Then customerId = CheckLogin(userName, password, Nothing)
-        If Not customerId.HasValue Then Return New List(Of clsAutheAuthenticateAndGetIdResult)
+        If Not customerId.HasValue Then Return New List(Of clsAuthenticateAndGetIdResult)
         Return VendorResults(customerId.Value)
     End Function
 
     ''' <summary>Like AuthenticateAndGetId, but a failure is one result with its reason, and the login is recorded.</summary>
-    Public Shared Function AuthenticateAndGetCustomerInfo(vendorUserName As String, vendorPassword As String, userName As String, password As String, calledFrom As String) As List(Of clsAutheAuthenticateAndGetIdResult)
+    Public Shared Function AuthenticateAndGetCustomerInfo(vendorUserName As String, vendorPassword As String, userName As String, password As String, calledFrom As String) As List(Of clsAuthenticateAndGetIdResult)
         Dim errorMessage As String = InvalidLogin
         Dim customerId As Integer? = Nothing
         If Vendor.Authenticate(vendorUserName, vendorPassword) Then customerId = CheckLogin(userName, password, errorMessage)
         RecordLogin(customerId, userName, vendorUserName, calledFrom)
         If Not customerId.HasValue Then
-            Return New List(Of clsAutheAuthenticateAndGetIdResult) From {
-                New clsAutheAuthenticateAndGetIdResult With {.LoginSuccessful = False, .ErrorMessage = errorMessage}}
+            Return New List(Of clsAuthenticateAndGetIdResult) From {
+                New clsAuthenticateAndGetIdResult With {.LoginSuccessful = False, .ErrorMessage = errorMessage}}
         End If
         Return VendorResults(customerId.Value)
     End Function

@@ -134,15 +134,15 @@ Public Class ActiveAccountManagers
     ''' Adds one row per field: a label, an empty spacer cell and a text box.
     ''' </summary>
     Public Sub InitDynamicFields(oTable As HtmlTable, strSettingName As String)
-        Dim oManagerList As ActiveAccountManager = Find(strSettingName)
+        Dim oManager As ActiveAccountManager = Find(strSettingName)
         ' An unknown group name leaves the table unchanged.
-        If oManagerList IsNot Nothing Then
-            For inx As Integer = 0 To oManagerList.ActiveAccountList.Count - 1
+        If oManager IsNot Nothing Then
+            For inx As Integer = 0 To oManager.ActiveAccountList.Count - 1
                 Dim tr As New HtmlTableRow()
                 Dim tdLabel As New HtmlTableCell()
                 Dim tdSeperate As New HtmlTableCell()
                 Dim tdTextbox As New HtmlTableCell()
-                With oManagerList.ActiveAccountList(inx)
+                With oManager.ActiveAccountList(inx)
                     Dim oLabel As New FieldLabel()
                     ' Keys must be unique within a group because they form the control IDs; for
                     ' example, key "ZIP" gives lbl_ZIP and txt_ZIP.

@@ -65,7 +65,7 @@ Partial Public Class DefaultLogin
     End Sub
 
     Private Sub SubmitButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SubmitButton.Click
-        Dim isSuccessfulLogin As Business.Customer.clsAutheAuthenticateAndGetIdResult = LoginUser(LoginTextBox.Text, PasswordTextBox.Text, RememberMeCheckBox.Checked, false, "WEB_LOGIN")
+        Dim isSuccessfulLogin As Business.Customer.clsAuthenticateAndGetIdResult = LoginUser(LoginTextBox.Text, PasswordTextBox.Text, RememberMeCheckBox.Checked, false, "WEB_LOGIN")
 
         'then it was logged in through above code else user was not logged in as password was wrong
         If isSuccessfulLogin IsNot Nothing AndAlso Not isSuccessfulLogin.LoginSuccessful

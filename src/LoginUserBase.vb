@@ -153,8 +153,8 @@ Public Class LoginUserBase
     End Function
 
 
-    Public Overridable Function LoginUser(ByVal userName As String, ByVal password As String, ByVal rememberMe As Boolean, ByVal ChangeEmail As Boolean, calledFrom As String) As Business.Customer.clsAutheAuthenticateAndGetIdResult
-        Dim result as List(of Business.Customer.clsAutheAuthenticateAndGetIdResult) = Business.Customer.SSOCustomerAuthenticate(userName, password, calledFrom)
+    Public Overridable Function LoginUser(ByVal userName As String, ByVal password As String, ByVal rememberMe As Boolean, ByVal ChangeEmail As Boolean, calledFrom As String) As Business.Customer.clsAuthenticateAndGetIdResult
+        Dim result as List(of Business.Customer.clsAuthenticateAndGetIdResult) = Business.Customer.SSOCustomerAuthenticate(userName, password, calledFrom)
 
         If result.Count > 0 
             If Not result(0).LoginSuccessful Then
@@ -313,19 +313,19 @@ Public Class LoginUserBase
     End Sub
 
     Private Function GenerateUrl(ByVal vendorUrl As String, ByVal encryptedCustomerToken As String) As String
-        Dim thing As String
+        Dim tokenParameter As String
 
         If vendorUrl.IndexOf("?") <> -1 Then
-            thing = "&ct="
+            tokenParameter = "&ct="
         Else
             If vendorUrl.EndsWith("?") Then
-                thing = "ct="
+                tokenParameter = "ct="
             Else
-                thing = "?ct="
+                tokenParameter = "?ct="
             End If
         End If
 
-        Return vendorUrl & thing & encryptedCustomerToken
+        Return vendorUrl & tokenParameter & encryptedCustomerToken
     End Function
 
     ''' <summary>

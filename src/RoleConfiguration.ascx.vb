@@ -742,8 +742,8 @@ Public MustInherit Class RoleConfiguration
         spRequest.IsUserDefinedFunction = False
         'Call the service and after getting the result, use the XDocument LINQ API to get the data 
         Dim output = (New SvcClient(Me.Session("UserId").ToString(), Me.Session("Pwd").ToString()).Post(Of Personify.DataServices.Connect.PersonifyDataSvc.StoredProcedureOutput)("GetStoredProcedureDataXML", spRequest))
-        Dim customertemp As XDocument = XDocument.Parse(output.Data)
-        Return ConvertToDataset(customertemp, "table_name")
+        Dim outputDocument As XDocument = XDocument.Parse(output.Data)
+        Return ConvertToDataset(outputDocument, "table_name")
     End Function
 
     Private Function ValidateSQLQuery(ByVal sqlQuery As String) As Boolean
@@ -759,8 +759,8 @@ Public MustInherit Class RoleConfiguration
         spRequest.IsUserDefinedFunction = False
         'Call the service and after getting the result, use the XDocument LINQ API to get the data 
         Dim output = (New SvcClient(Me.Session("UserId").ToString(), Me.Session("Pwd").ToString()).Post(Of Personify.DataServices.Connect.PersonifyDataSvc.StoredProcedureOutput)("GetStoredProcedureDataXML", spRequest))
-        Dim customer As XDocument = XDocument.Parse(output.Data)
-        Dim r As DataSet = ConvertToDataset(customer, "error_message_statement")
+        Dim outputDocument As XDocument = XDocument.Parse(output.Data)
+        Dim r As DataSet = ConvertToDataset(outputDocument, "error_message_statement")
         If Not r Is Nothing AndAlso
         Not r.Tables Is Nothing AndAlso
         r.Tables.Count > 0 AndAlso
@@ -799,8 +799,8 @@ Public MustInherit Class RoleConfiguration
         spRequest.IsUserDefinedFunction = False
         'Call the service and after getting the result, use the XDocument LINQ API to get the data 
         Dim output = (New SvcClient(Me.Session("UserId").ToString(), Me.Session("Pwd").ToString()).Post(Of Personify.DataServices.Connect.PersonifyDataSvc.StoredProcedureOutput)("GetStoredProcedureDataXML", spRequest))
-        Dim customertemp As XDocument = XDocument.Parse(output.Data)
-        Return ConvertToDataset(customertemp, "column_name")
+        Dim outputDocument As XDocument = XDocument.Parse(output.Data)
+        Return ConvertToDataset(outputDocument, "column_name")
     End Function
 
     Function PopulateColumnList(ByVal sRoleTable As String) As Boolean

@@ -766,17 +766,17 @@ Public MustInherit Class SSOVendor
     End Sub
 
     Private Sub ResetControls(oParentControl As Control)
-        Dim nCulture As Integer
+        Dim nIndex As Integer
         Dim oCtl As Control
-        For nCulture = oParentControl.Controls.Count - 1 To 1 Step -1
-            If TypeOf oParentControl.Controls(nCulture) Is TextBox Then
-                oCtl = oParentControl.Controls(nCulture)
+        For nIndex = oParentControl.Controls.Count - 1 To 1 Step -1
+            If TypeOf oParentControl.Controls(nIndex) Is TextBox Then
+                oCtl = oParentControl.Controls(nIndex)
                 With CType(oCtl, TextBox)
                     .Text = ""
                 End With
             End If
-            If (TypeOf oParentControl.Controls(nCulture) Is CheckBox) Then
-                oCtl = oParentControl.Controls(nCulture)
+            If (TypeOf oParentControl.Controls(nIndex) Is CheckBox) Then
+                oCtl = oParentControl.Controls(nIndex)
                 With CType(oCtl, CheckBox)
                     .Checked = False
                 End With
@@ -874,7 +874,7 @@ Public MustInherit Class SSOVendor
         Me.MultiView1.ActiveViewIndex += 2
     End Sub
 
-    Public Sub ExportToExcel(WebServiceList As GridView)
+    Public Sub ExportToExcel(VendorList As GridView)
 
         Response.Clear()
         Response.AddHeader("content-disposition", "attachment;filename=VendorList.xls")
@@ -891,7 +891,7 @@ Public MustInherit Class SSOVendor
         Dim frm = New HtmlForm
         Controls.Add(frm)
 
-        frm.Controls.Add(WebServiceList)
+        frm.Controls.Add(VendorList)
         frm.RenderControl(htmlWrite)
         Response.Write(stringWrite.ToString())
         Response.End()

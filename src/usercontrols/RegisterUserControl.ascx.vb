@@ -174,17 +174,17 @@ Public Class RegisterUserControl
     End Property
 
     Private Function GenerateUrl(ByVal vendorUrl As String, ByVal encryptedCustomerToken As String) As String
-        Dim temp As String
+        Dim tokenParameter As String
 
         If vendorUrl.IndexOf("?") <> -1 Then
-            temp = "&ct="
+            tokenParameter = "&ct="
         ElseIf vendorUrl.EndsWith("?") Then
-            temp = "ct="
+            tokenParameter = "ct="
         Else
-            temp = "?ct="
+            tokenParameter = "?ct="
         End If
 
-        Return vendorUrl + temp + encryptedCustomerToken
+        Return vendorUrl + tokenParameter + encryptedCustomerToken
     End Function
 End Class
 End Namespace

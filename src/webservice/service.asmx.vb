@@ -1054,7 +1054,7 @@ Public Class service
     <WebMethod(Description:="Verifies that the customers credentials are valid. This function returns the TIMSS customer Identifier. ")> _
     Public Overridable Function CustomerAuthenticateAndGetId(ByVal vendorUsername As String, ByVal vendorPassword As String, ByVal customerUserName As String, ByVal customerPassword As String) As CustomerAuthenticateAndGetCustomerIdResult
 
-        Dim tmpAthAuthenticateResult As List(Of TIMSSSSO.Business.Customer.clsAutheAuthenticateAndGetIdResult)
+        Dim authenticateResults As List(Of TIMSSSSO.Business.Customer.clsAuthenticateAndGetIdResult)
 
         Dim result As New CustomerAuthenticateAndGetCustomerIdResult
 
@@ -1066,18 +1066,18 @@ Public Class service
 
         If (Business.Vendor.AuthenticateAndAuthorizeAccess(vendorUsername, vendorPassword, GetWS_Url("/CustomerAuthenticateAndGetId"))) Then
 
-            tmpAthAuthenticateResult = Business.Customer.AuthenticateAndGetId(vendorUsername, vendorPassword, customerUserName, customerPassword)
+            authenticateResults = Business.Customer.AuthenticateAndGetId(vendorUsername, vendorPassword, customerUserName, customerPassword)
 
-            For iCounter As Integer = 0 To tmpAthAuthenticateResult.Count - 1
+            For iCounter As Integer = 0 To authenticateResults.Count - 1
 
-                If tmpAthAuthenticateResult(iCounter).IsTimssVendor Then
-                    VendorCustomerId = tmpAthAuthenticateResult(iCounter).VendorCustomerId
+                If authenticateResults(iCounter).IsTimssVendor Then
+                    VendorCustomerId = authenticateResults(iCounter).VendorCustomerId
                     Exit For
                 End If
 
             Next
 
-            If tmpAthAuthenticateResult.Count = 0 Then
+            If authenticateResults.Count = 0 Then
                 result.Result = False
                 result.CustomerId = String.Empty
             Else
@@ -1117,7 +1117,7 @@ Public Class service
     <WebMethod(Description:="Verifies that the customers credentials are valid. This function returns the Personify customer Identifier. In addition this method logs, the Login action in database.")> _
     Public Overridable Function CustomerAuthenticateAndGetCustomerInfo(ByVal vendorUsername As String, ByVal vendorPassword As String, ByVal customerUserName As String, ByVal customerPassword As String, ByVal calledFrom As String) As CustomerAuthenticateAndGetCustomerIdResult
 
-        Dim tmpAthAuthenticateResult As List(Of TIMSSSSO.Business.Customer.clsAutheAuthenticateAndGetIdResult)
+        Dim authenticateResults As List(Of TIMSSSSO.Business.Customer.clsAuthenticateAndGetIdResult)
 
         Dim result As New CustomerAuthenticateAndGetCustomerIdResult
 
@@ -1129,17 +1129,17 @@ Public Class service
 
         If (Business.Vendor.AuthenticateAndAuthorizeAccess(vendorUsername, vendorPassword, GetWS_Url("/CustomerAuthenticateAndGetCustomerInfo"))) Then
 
-            tmpAthAuthenticateResult = Business.Customer.AuthenticateAndGetCustomerInfo(vendorUsername, vendorPassword, customerUserName, customerPassword, calledFrom)
+            authenticateResults = Business.Customer.AuthenticateAndGetCustomerInfo(vendorUsername, vendorPassword, customerUserName, customerPassword, calledFrom)
 
-            result.Errors = New String(tmpAthAuthenticateResult.Count - 1) {}
+            result.Errors = New String(authenticateResults.Count - 1) {}
 
-            For iCounter As Integer = 0 To tmpAthAuthenticateResult.Count - 1
+            For iCounter As Integer = 0 To authenticateResults.Count - 1
 
-                result.Result = tmpAthAuthenticateResult(iCounter).LoginSuccessful
-                result.Errors(iCounter) = tmpAthAuthenticateResult(iCounter).ErrorMessage
+                result.Result = authenticateResults(iCounter).LoginSuccessful
+                result.Errors(iCounter) = authenticateResults(iCounter).ErrorMessage
 
-                If tmpAthAuthenticateResult(iCounter).IsTimssVendor AndAlso (Not String.IsNullOrEmpty(tmpAthAuthenticateResult(iCounter).VendorCustomerId)) Then
-                    result.CustomerId = tmpAthAuthenticateResult(iCounter).VendorCustomerId
+                If authenticateResults(iCounter).IsTimssVendor AndAlso (Not String.IsNullOrEmpty(authenticateResults(iCounter).VendorCustomerId)) Then
+                    result.CustomerId = authenticateResults(iCounter).VendorCustomerId
                     Exit For
                 End If
 
@@ -1176,7 +1176,7 @@ Public Class service
     <WebMethod(Description:="Verifies that the customers credentials are valid. This function returns the Vendor customer Identifier. ")> _
     Public Overridable Function CustomerAuthenticateAndGetVendorCustomerId(ByVal vendorUsername As String, ByVal vendorPassword As String, ByVal customerUserName As String, ByVal customerPassword As String) As CustomerAuthenticateAndGetCustomerIdResult
 
-        Dim tmpAthAuthenticateResult As List(Of TIMSSSSO.Business.Customer.clsAutheAuthenticateAndGetIdResult)
+        Dim authenticateResults As List(Of TIMSSSSO.Business.Customer.clsAuthenticateAndGetIdResult)
 
         Dim result As New CustomerAuthenticateAndGetCustomerIdResult
 
@@ -1187,18 +1187,18 @@ Public Class service
 
         If (Business.Vendor.AuthenticateAndAuthorizeAccess(vendorUsername, vendorPassword, GetWS_Url("/CustomerAuthenticateAndGetVendorCustomerId"))) Then
 
-            tmpAthAuthenticateResult = Business.Customer.AuthenticateAndGetId(vendorUsername, vendorPassword, customerUserName, customerPassword)
+            authenticateResults = Business.Customer.AuthenticateAndGetId(vendorUsername, vendorPassword, customerUserName, customerPassword)
 
-            For iCounter As Integer = 0 To tmpAthAuthenticateResult.Count - 1
+            For iCounter As Integer = 0 To authenticateResults.Count - 1
 
-                If String.Compare(tmpAthAuthenticateResult(iCounter).VendorUserName, vendorUsername, True) = 0 Then
-                    VendorCustomerId = tmpAthAuthenticateResult(iCounter).VendorCustomerId
+                If String.Compare(authenticateResults(iCounter).VendorUserName, vendorUsername, True) = 0 Then
+                    VendorCustomerId = authenticateResults(iCounter).VendorCustomerId
                     Exit For
                 End If
 
             Next
 
-            If tmpAthAuthenticateResult.Count = 0 Then
+            If authenticateResults.Count = 0 Then
                 result.Result = False
                 result.CustomerId = String.Empty
             Else
