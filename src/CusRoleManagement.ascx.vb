@@ -104,7 +104,7 @@ Public MustInherit Class CusRoleManagement
         End If
         Try
 
-            bSuccess = oSSODataAccess.AddCustomerRole(cboAvailableRoles.SelectedItem.Value, oSSODataAccess.GetCustomerId(txtCustomerId.Text), lblSearchName.Text, CType(0, Boolean), sUserName)
+            bSuccess = oSSODataAccess.AddCustomerRole(cboAvailableRoles.SelectedItem.Value, oSSODataAccess.GetCustomerId(txtCustomerId.Text), lblSearchName.Text, False, sUserName)
 
             If bSuccess Then
                 GetRoleCustomerList(txtCustomerId.Text)
@@ -319,16 +319,16 @@ Public MustInherit Class CusRoleManagement
     Private Sub grdSSOSearchList_SelectedIndexChanging(ByVal sender As Object, ByVal e As GridViewSelectEventArgs) Handles grdSSOSearchList.SelectedIndexChanging
 
 
-        lblSearchName.Text = Convert.ToString(grdSSOSearchList.Rows(e.NewSelectedIndex).Cells(4).Text)
-        txtCustomerId.Text = Convert.ToString(grdSSOSearchList.Rows(e.NewSelectedIndex).Cells(1).Text)
+        lblSearchName.Text = grdSSOSearchList.Rows(e.NewSelectedIndex).Cells(4).Text
+        txtCustomerId.Text = grdSSOSearchList.Rows(e.NewSelectedIndex).Cells(1).Text
         GetRoleCustomerList(txtCustomerId.Text)
         GetAvailableRoles(txtCustomerId.Text)
         RoleMultiView.ActiveViewIndex = 1
     End Sub
     Private Sub grdTIMSSSearchList_SelectedIndexChanging(ByVal sender As Object, ByVal e As GridViewSelectEventArgs) Handles grdTIMSSSearchList.SelectedIndexChanging
 
-        txtCustomerId.Text = Convert.ToString(grdTIMSSSearchList.Rows(e.NewSelectedIndex).Cells(1).Text)
-        lblSearchName.Text = Convert.ToString(grdTIMSSSearchList.Rows(e.NewSelectedIndex).Cells(2).Text)
+        txtCustomerId.Text = grdTIMSSSearchList.Rows(e.NewSelectedIndex).Cells(1).Text
+        lblSearchName.Text = grdTIMSSSearchList.Rows(e.NewSelectedIndex).Cells(2).Text
 
         If Not IsSSOAccountExist(grdTIMSSSearchList.Rows(e.NewSelectedIndex).Cells(1).Text) Then
             Exit Sub

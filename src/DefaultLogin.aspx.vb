@@ -115,7 +115,7 @@ Partial Public Class DefaultLogin
         Dim item As ActiveAccountSettingItem
 
         If ActiveAccs.Count = 1 Then
-            ActiveAccount = New ActiveAccountManager(CType(ActiveAccs(0).Attributes("Enable").Value, Boolean), CType(ActiveAccs(0).Attributes("ActiveURL").Value, String))
+            ActiveAccount = New ActiveAccountManager(CType(ActiveAccs(0).Attributes("Enable").Value, Boolean), ActiveAccs(0).Attributes("ActiveURL").Value)
 
             For Each nodeExternalLogin In ActiveAccs(0).ChildNodes()
 

@@ -21,7 +21,7 @@ Public MustInherit Class RoleConfiguration
                 oSSODataAccess = New Business.SSODataAccess
             End If
             If Not System.Configuration.ConfigurationManager.AppSettings("TIMSSVersion") Is Nothing Then
-                oVersion = System.Configuration.ConfigurationManager.AppSettings("TIMSSVersion").ToString
+                oVersion = System.Configuration.ConfigurationManager.AppSettings("TIMSSVersion")
             Else
                 oVersion = "TIMSS7"
             End If
@@ -121,7 +121,7 @@ Public MustInherit Class RoleConfiguration
     Private Sub btnQueryRole1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQueryRole1.Click
         If Not QueryRole() Then
             Dim sMessage As String = "<script>alert('No Records Found');</Script>"
-            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", (sMessage))
+            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", sMessage)
         End If
     End Sub
 
@@ -163,20 +163,20 @@ Public MustInherit Class RoleConfiguration
                 Else
                     sMessage = "<script>alert('Following Fields are required:\n- " & Me.lblRoleID.Text & "\n- " & Me.lblRoleTable.Text & "\n- " & Me.lbCusColID.Text & "\n- " & Me.lblSubID.Text & "\n- " & Me.lblCusLevel.Text & "\n- " & Me.lblRoleStartTime.Text & "\n- " & Me.lblEODCustomCriteria.Text & "\n- " & Me.lblEODScheuduleEvery.Text & "');</Script>"
                 End If
-                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", (sMessage))
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", sMessage)
                 Return False
             End If
 
         ElseIf sType = "INC" Then
             If (String.IsNullOrEmpty(Me.mlIncCustomCriteria.Text) And Not String.IsNullOrEmpty(Me.txtIncScheduleEvery.Text)) Or (String.IsNullOrEmpty(Me.txtIncScheduleEvery.Text) And Not String.IsNullOrEmpty(Me.mlIncCustomCriteria.Text)) Then
                 sMessage = "<script>alert('Following Fields are required on Inclusion Tab:\n- " & Me.lblIncCustomCriteria.Text & "\n- " & Me.lblIncScheuduleEvery.Text & "');</Script>"
-                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", (sMessage))
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", sMessage)
                 Return False
             End If
         ElseIf sType = "EXC" Then
             If (String.IsNullOrEmpty(Me.mlExcCustomCriteria.Text) And Not String.IsNullOrEmpty(Me.txtExcScheduleEvery.Text)) Or (String.IsNullOrEmpty(Me.txtExcScheduleEvery.Text) And Not String.IsNullOrEmpty(Me.mlExcCustomCriteria.Text)) Then
                 sMessage = "<script>alert('Following Fields are required on Exclusion Tab:\n- " & Me.lblExcCustomCriteria.Text & "\n- " & Me.lblExcScheuduleEvery.Text & "');</Script>"
-                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", (sMessage))
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", sMessage)
                 Return False
             End If
         End If
@@ -599,13 +599,13 @@ Public MustInherit Class RoleConfiguration
             aDay += sDay.Substring(0, 3) + ","
         Next
         aDay = aDay.TrimEnd(delimStr)
-        Dim aFormat As String = System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.ToString() ' Gets the short date format.
+        Dim aFormat As String = System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern ' Gets the short date format.
         Return "javascript:popupCal('Cal','" + Field.ClientID + "','" + aFormat + "','" + aMonth + "','" + aDay + "');"
 
     End Function
 
     Private Sub grdIMSRoleList_SelectedIndexChanging(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewSelectEventArgs) Handles grdIMSRoleList.SelectedIndexChanging
-        Dim nNewIndex As Integer = Convert.ToInt32(e.NewSelectedIndex)
+        Dim nNewIndex As Integer = e.NewSelectedIndex
         Me.lblMode.Text = "Edit"
         ResetControls()
         PopulateFieldsWithData(nNewIndex)
@@ -622,45 +622,45 @@ Public MustInherit Class RoleConfiguration
             If Convert.ToDouble(sMinutes) < 60 Then
                 If sUpdateType = "E" Then
                     Me.txtEODScheduleEvery.Text = sMinutes
-                    Me.cboEODEvery.SelectedValue = Convert.ToString(1)
+                    Me.cboEODEvery.SelectedValue = "1"
                     Return Me.txtEODScheduleEvery.Text
                 ElseIf sUpdateType = "I" Then
                     Me.txtIncScheduleEvery.Text = sMinutes
-                    Me.cboIncEvery.SelectedValue = Convert.ToString(1)
+                    Me.cboIncEvery.SelectedValue = "1"
                     Return Me.txtEODScheduleEvery.Text
                 ElseIf sUpdateType = "X" Then
                     Me.txtExcScheduleEvery.Text = sMinutes
-                    Me.cboExcEvery.SelectedValue = Convert.ToString(1)
+                    Me.cboExcEvery.SelectedValue = "1"
                     Return Me.txtEODScheduleEvery.Text
                 End If
 
             ElseIf Convert.ToDouble(sMinutes) >= 60 And Convert.ToDouble(sMinutes) < 1440 Then
                 If sUpdateType = "E" Then
                     Me.txtEODScheduleEvery.Text = (Convert.ToDouble(sMinutes) / 60).ToString
-                    Me.cboEODEvery.SelectedValue = Convert.ToString(60)
+                    Me.cboEODEvery.SelectedValue = "60"
                     Return Me.txtEODScheduleEvery.Text
                 ElseIf sUpdateType = "I" Then
                     Me.txtIncScheduleEvery.Text = (Convert.ToDouble(sMinutes) / 60).ToString
-                    Me.cboIncEvery.SelectedValue = Convert.ToString(60)
+                    Me.cboIncEvery.SelectedValue = "60"
                     Return Me.txtEODScheduleEvery.Text
                 ElseIf sUpdateType = "X" Then
                     Me.txtExcScheduleEvery.Text = (Convert.ToDouble(sMinutes) / 60).ToString
-                    Me.cboExcEvery.SelectedValue = Convert.ToString(60)
+                    Me.cboExcEvery.SelectedValue = "60"
                     Return Me.txtEODScheduleEvery.Text
                 End If
 
             ElseIf Convert.ToDouble(sMinutes) >= 1440 Then
                 If sUpdateType = "E" Then
                     Me.txtEODScheduleEvery.Text = (Convert.ToDouble(sMinutes) / 1440).ToString
-                    Me.cboEODEvery.SelectedValue = Convert.ToString(1440)
+                    Me.cboEODEvery.SelectedValue = "1440"
                     Return Me.txtEODScheduleEvery.Text
                 ElseIf sUpdateType = "I" Then
                     Me.txtIncScheduleEvery.Text = (Convert.ToDouble(sMinutes) / 1440).ToString
-                    Me.cboIncEvery.SelectedValue = Convert.ToString(1440)
+                    Me.cboIncEvery.SelectedValue = "1440"
                     Return Me.txtEODScheduleEvery.Text
                 ElseIf sUpdateType = "X" Then
                     Me.txtExcScheduleEvery.Text = (Convert.ToDouble(sMinutes) / 1440).ToString
-                    Me.cboExcEvery.SelectedValue = Convert.ToString(1440)
+                    Me.cboExcEvery.SelectedValue = "1440"
                     Return Me.txtEODScheduleEvery.Text
                 End If
 
@@ -859,7 +859,7 @@ Public MustInherit Class RoleConfiguration
         If Me.lblMode.Text = "New" Then
             If IsRoleExist(Me.txtRoleID.Text) Then
                 sMessage = "<script>alert('Role Id: " & System.Web.HttpUtility.JavaScriptStringEncode(Me.txtRoleID.Text) & "already Exists. Please enter different Role Id.');</Script>"
-                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Infirmation", (sMessage))
+                Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Infirmation", sMessage)
                 Return
             End If
             If Not InsertIMSRecord() Then
@@ -897,7 +897,7 @@ Public MustInherit Class RoleConfiguration
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         If DeleteIMSRole(Me.txtRoleID.Text) > 0 Then
             Dim sMessage As String = "<script>alert('Record Deleted Sucessfully?');</Script>"
-            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Infirmation", (sMessage))
+            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Infirmation", sMessage)
             ResetControls()
             Me.lblMode.Text = "Search"
             QueryRole()
@@ -924,7 +924,7 @@ Public MustInherit Class RoleConfiguration
     Private Sub txtStartDate_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStartDate.TextChanged
         If Not IsDate(txtStartDate.Text) Then
             Dim sMessage As String = "<script>alert('Not a valid Start Date. Please correct the date.');</Script>"
-            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Infirmation", (sMessage))
+            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Infirmation", sMessage)
         End If
     End Sub
 
@@ -937,7 +937,7 @@ Public MustInherit Class RoleConfiguration
             End If
         Catch ex As Exception
             sMessage = "<script>alert('" & System.Web.HttpUtility.JavaScriptStringEncode(ex.ToString()) & "');</Script>"
-            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", (sMessage))
+            Page.ClientScript.RegisterClientScriptBlock(Me.GetType(), "Information", sMessage)
         End Try
         Return False
     End Function

@@ -274,7 +274,7 @@ Public MustInherit Class SSOVendor
         Next
 
         weeks = weeks.TrimEnd(Delims)
-        strFormat = System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern.ToString
+        strFormat = System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern
 
         jsString = "javascript:popupCal('Cal','" + Field.ClientID + "','" + strFormat + "','" + months + "','" + weeks + "');"
         Return jsString
