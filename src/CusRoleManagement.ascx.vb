@@ -231,13 +231,7 @@ Public MustInherit Class CusRoleManagement
     Public Function BuildSQLOriginal(Optional ByVal sRecCount As String = "") As String
 
         Dim SQLquery As String
-        Dim sbuilder As New StringBuilder()
-        Dim bParam As Boolean
-        Dim sSelect As String
-        Dim sWhere As String
         SQLquery = ""
-        sWhere = ""
-        bParam = False
         If sRecCount = "COUNT" Then
             SQLquery = "Select count(*) as COUNT from VendorCustomer VC, Customer C, IMSRoleCustomer IRC where VC.customerid = C.id  and VC.customerId = IRC.customerId"
         ElseIf chkTOPn.Checked Then
@@ -372,14 +366,8 @@ Public MustInherit Class CusRoleManagement
     Public Function BuildSQL(Optional ByVal sRecCount As String = "") As String
 
         Dim SQLquery As String
-        Dim sbuilder As New StringBuilder()
-        Dim bParam As Boolean
-        Dim sSelect As String
-        Dim sWhere As String
         Dim sFromTable As String
         SQLquery = ""
-        sWhere = ""
-        bParam = False
         sFromTable = "(select IRC.RoleId, VC.VendorCustomerId, VC.customerId, C.userName, C.Email, IRC.SearchName, IRC.Disabled, IRC.Manualoverride  from VendorCustomer VC, Customer C left join IMSRoleCustomer IRC  on C.id = IRC.customerId where VC.customerid = C.id )"
 
         If sRecCount = "COUNT" Then

@@ -194,7 +194,7 @@ Public Class LoginUserBase
 
     Private Sub CompleteLoginCustomer(ssoCustomer As Business.Customer, rememberMe As Boolean, ChangeEmail As Boolean)
         'Add to the session.
-        Dim ret As Boolean = LoginCustomer(ssoCustomer, rememberMe, ChangeEmail)
+        LoginCustomer(ssoCustomer, rememberMe, ChangeEmail)
     End Sub
 
     ''' <summary>

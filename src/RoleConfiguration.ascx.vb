@@ -126,7 +126,6 @@ Public MustInherit Class RoleConfiguration
     End Sub
 
     Function QueryRole() As Boolean
-        Dim sMessage As String = "<script>alert('Role Id or Description is required');</Script>"
         Dim sWhere As String = ""
         If String.IsNullOrEmpty(txtRoleIdSearch.Text) And String.IsNullOrEmpty(txtRoleDescrSearch.Text) Then
             txtRoleIdSearch.Text = "%"
@@ -581,8 +580,7 @@ Public MustInherit Class RoleConfiguration
             Me.cboStartMinutes.SelectedValue = nMinute.ToString
             Return Me.txtStartDate.Text
         ElseIf sProcess = "Build" Then
-            Dim dateTimeLocal As String = (nYear.ToString & "-" & nMonth.ToString & "-" & nDay.ToString & " " & Me.cboStartHours.SelectedValue & ":" & Me.cboStartMinutes.SelectedValue)
-            Return dateTimeLocal
+            Return nYear.ToString & "-" & nMonth.ToString & "-" & nDay.ToString & " " & Me.cboStartHours.SelectedValue & ":" & Me.cboStartMinutes.SelectedValue
         Else
             Return ""
         End If
@@ -887,8 +885,7 @@ Public MustInherit Class RoleConfiguration
     Private Function DeleteIMSRole(ByVal sRoleID As String) As Integer
         sRoleID = "RoleId = '" & EscapeSqlText(sRoleID) & "'"
         Try
-            Dim nRecordCount As Integer = oSSODataAccess.DeleteIMSRole(sRoleID)
-            Return nRecordCount
+            Return oSSODataAccess.DeleteIMSRole(sRoleID)
         Catch ex As Exception
             ShowPopupMessage("Error: " & System.Web.HttpUtility.HtmlEncode(ex.Message), False)
         End Try

@@ -412,9 +412,6 @@ Public MustInherit Class SSOVendor
         Dim blnIsTIMSSVendor As Boolean
         Dim sEditOper As String = ""
 
-        ''PWD Block in methods GenPwdBlock fn
-        Dim sKey As String = String.Empty
-
         ''2. Set all local variables
         nIdentifier = Convert.ToInt32(txtIdentifier.Text)
         sAddRecDate = Convert.ToString(DateTime.Now)
@@ -515,8 +512,6 @@ Public MustInherit Class SSOVendor
     End Sub
 
     Public Function EncryptPwdBlock(nLength As Integer, sCommandName As String) As String
-        Dim nIntLen As Integer = nLength
-        Dim nbytelen As Integer = nLength
         Dim sFinalString As String = ""
 
         ''1. Declare local variable
@@ -524,22 +519,22 @@ Public MustInherit Class SSOVendor
         ''2. Set all local variables
         Select Case sCommandName
             Case "Password"
-                Dim sPWDString As String = RandomStringGenerator(nIntLen)
+                Dim sPWDString As String = RandomStringGenerator(nLength)
                 Dim Adata As String
-                Dim bData() As Byte = New Byte(nIntLen - 1) {}
+                Dim bData() As Byte = New Byte(nLength - 1) {}
 
-                For i As Integer = 0 To nIntLen - 1
+                For i As Integer = 0 To nLength - 1
                     Adata = sPWDString.Substring(i, 1)
                     bData(i) = Convert.ToByte(Asc(Adata))
                 Next
                 sFinalString = ToHexaDecimal(bData).ToUpper
             Case "Block"
-                Dim bData() As Byte = New Byte(nbytelen - 1) {}
-                Dim sPWDString As String = RandomStringGenerator(nIntLen)
+                Dim bData() As Byte = New Byte(nLength - 1) {}
+                Dim sPWDString As String = RandomStringGenerator(nLength)
                 Dim Adata As String
 
                 ''3. Perform functions. If fail is encountered throw an error and stop 
-                For i As Integer = 0 To nbytelen - 1
+                For i As Integer = 0 To nLength - 1
                     Adata = sPWDString.Substring(i, 1)
                     bData(i) = Convert.ToByte(Asc(Adata))
                 Next
@@ -725,7 +720,6 @@ Public MustInherit Class SSOVendor
 
     Public Function UpdateWebServiceGrants() As Boolean
 
-        Dim arrItems As ArrayList = New ArrayList
         Dim bUpdated As Boolean = False
         Dim _nVendorId As Integer = Convert.ToInt16(txtId.Text)
 

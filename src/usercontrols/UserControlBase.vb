@@ -112,8 +112,7 @@ Public Class UserControlBase
             End If
 
             Dim requestString As String = accountManager.ActiveURL & "ValidateUser.aspx?vp=" + Server.UrlEncode(TIMSS.Common.Encryption.Encrypt(strTextBoxString))
-            Dim active As String = GetPersonifyCustomerId(requestString)
-            Return active
+            Return GetPersonifyCustomerId(requestString)
         Catch ex As Exception
             Return "NO"
         End Try

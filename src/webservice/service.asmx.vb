@@ -670,7 +670,7 @@ Public Class service
                 Dim customer As New Business.Customer
                 customer.Load(userName)
 
-                Dim session As String = customer.CreateNewSession(False)
+                customer.CreateNewSession(False)
                 token = customer.GenerateCustomerToken(vendor.Identifier)
                 result.NewCustomerToken = token
 
@@ -834,7 +834,6 @@ Public Class service
         AuthenticateAuthorize("/SSOCustomerUpdatePassword", vendorUsername, vendorPassword)
 
         Dim result As New SSOCustomerUpdateResult
-        Dim errorText As String = ""
         Dim UserCount As Integer = 0
 
         If (Not Business.Customer.PasswordIsStrong(newPassword)) Then
@@ -933,8 +932,6 @@ Public Class service
 
         vendor.Load(vendorUsername)
 
-        Dim customer As New Business.Customer
-
         If Business.Customer.DeleteDuplicateCustomer(DuplicateCustomerXML, vendor.Name, errorText) Then
             result.Result = True
         Else
@@ -974,8 +971,6 @@ Public Class service
 
         vendor.Load(vendorUsername)
 
-        Dim customer As New Business.Customer
-
         If Business.Customer.DeleteAnonymizedCustomer(masterCustomerID, subCustomerId, vendor.Name, errorText) Then
             result.Result = True
         Else
@@ -1007,7 +1002,6 @@ Public Class service
         AuthenticateAuthorize("/SSOCustomerDoesVendorCustomerExist", vendorUsername, vendorPassword)
 
         Dim result As New SSOVendorCustomerResult
-        Dim customer As New Business.Customer
 
         If Business.Customer.UserNameExists(username) Then
             Dim dtVendorTable As DataTable = Business.Customer.DoesUserBelongToVendor(username, vendorUsername)
@@ -1057,8 +1051,6 @@ Public Class service
         Dim authenticateResults As List(Of TIMSSSSO.Business.Customer.clsAuthenticateAndGetIdResult)
 
         Dim result As New CustomerAuthenticateAndGetCustomerIdResult
-
-        Dim vendorIdentifier As String = String.Empty
 
         Dim VendorCustomerId As String = String.Empty
 
@@ -1123,8 +1115,6 @@ Public Class service
 
         Dim VendorCustomerId As String = String.Empty
 
-        Dim vendorIdentifier As String = String.Empty
-
         If IsModelAssociation(vendorUsername) Then Return CustomerAuthenticateAndGetVendorCustomerId(vendorUsername, vendorPassword, customerUserName, customerPassword)
 
         If (Business.Vendor.AuthenticateAndAuthorizeAccess(vendorUsername, vendorPassword, GetWS_Url("/CustomerAuthenticateAndGetCustomerInfo"))) Then
@@ -1179,8 +1169,6 @@ Public Class service
         Dim authenticateResults As List(Of TIMSSSSO.Business.Customer.clsAuthenticateAndGetIdResult)
 
         Dim result As New CustomerAuthenticateAndGetCustomerIdResult
-
-        Dim vendorIdentifier As String = String.Empty
 
         Dim VendorCustomerId As String = String.Empty
 
@@ -1352,7 +1340,6 @@ Public Class service
 
         Dim result As New SSOCustomerUpdateResult
         Dim errorText As String = ""
-        Dim UserCount As Integer = 0
 
         If (newUserName.Trim() = "") Then
             result.Errors = New String(0) {}
@@ -1405,7 +1392,6 @@ Public Class service
         AuthenticateAuthorize("/SSOCustomerUpdatePasswordByTimssID", vendorUsername, vendorPassword)
 
         Dim result As New SSOCustomerUpdateResult
-        Dim errorText As String = ""
 
         If (Not Business.Customer.PasswordIsStrong(newPassword)) Then
             result.Errors = New String(0) {}
@@ -1455,7 +1441,6 @@ Public Class service
         AuthenticateAuthorize("/SSOCustomerUpdatePasswordByUserName", vendorUsername, vendorPassword)
 
         Dim result As New SSOCustomerUpdateResult
-        Dim errorText As String = ""
 
 
         If (Not Business.Customer.PasswordIsStrong(newPassword)) Then
@@ -1620,7 +1605,7 @@ Public Class service
                 Dim customer As New Business.Customer
                 customer.Load(userName)
 
-                Dim session As String = customer.CreateNewSession(False)
+                customer.CreateNewSession(False)
                 token = customer.GenerateCustomerToken(vendor.Identifier)
 
                 result.Result = True
@@ -1658,7 +1643,6 @@ Public Class service
         AuthenticateAuthorize("/SSOEnableDisableCustomerAccount", vendorUsername, vendorPassword)
 
         Dim result As New SSOCustomerUpdateResult
-        Dim errorText As String = ""
 
 
         Dim vendor As New Business.Vendor
